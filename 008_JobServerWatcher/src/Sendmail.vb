@@ -1,0 +1,30 @@
+Public Class Sendmail
+
+    Public Subject As String
+    Public Body As String
+    Public Attachment As String
+    Public FromAddress As String
+    Public FromName As String
+    Public ToAddress As String
+    Public ToName As String
+    Public SMTPServer As String
+    Public UserName As String
+    Public Password As String
+
+    Private SendError As Boolean
+    Private WithEvents Mail As vbSendMail.clsSendMail
+
+    ''' <summary>
+    ''' Shows the failure in a message box, which blocks until dismissed, and records it in
+    ''' SendError.
+    ''' </summary>
+    Public Sub Mail_SendFailed(ByRef Explanation As String)
+        MsgBox("Mail send failed:" & Explanation)
+        SendError = True
+    End Sub
+
+    Private Sub Mail_SendSuccesful()
+        SendError = False
+    End Sub
+
+End Class
