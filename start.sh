@@ -1,0 +1,9 @@
+#!/bin/bash
+# Runs the built program or example NAME under Mono: ./start.sh NAME [args]
+cd "$(dirname "$0")"
+NAME=$1; shift
+export MONO_IOMAP=all
+export MONO_EVENTLOG_TYPE=${MONO_EVENTLOG_TYPE:-local:$PWD/eventlog}
+EXE=$(ls */src/bin/Debug/net48/"$NAME".exe */example/bin/Debug/net48/"$NAME".exe 2>/dev/null | head -1)
+[ -n "$EXE" ] || { echo "$NAME is not built: run ./build.sh" >&2; exit 1; }
+exec mono "$EXE" "$@"
