@@ -317,7 +317,7 @@ namespace SyvaTia
                 {
                     // The trailing separator keeps a sibling folder from matching. With origin
                     // C:\Data, C:\Data\Out is rejected but C:\Data2 is allowed.
-                    string MaskSubDirTo = OriginPathTextBox.Text + "\\";
+                    string MaskSubDirTo = OriginPathTextBox.Text + Path.DirectorySeparatorChar;
                     if (DestinationPathTextBox.Text.Contains(MaskSubDirTo))
                     {
                         ExportButton.Enabled = false; ImportButton.Enabled = false;
@@ -352,7 +352,7 @@ namespace SyvaTia
                 }
                 else
                 {
-                    string MaskSubDirTo = OriginPathTextBox.Text + "\\";
+                    string MaskSubDirTo = OriginPathTextBox.Text + Path.DirectorySeparatorChar;
                     if (DestinationPathTextBox.Text.Contains(MaskSubDirTo))
                     {
                         ExportButton.Enabled = false; ImportButton.Enabled = false;
@@ -391,6 +391,46 @@ namespace SyvaTia
 
             //Enable buttons
             ExportButton.Enabled = true; ImportButton.Enabled = true; SelectOriginButton.Enabled = true; SelectDestinationButton.Enabled = true;
+        }
+
+        /// <summary>
+        /// This applies the same steps as the import handler, crypting instead of decrypting.
+        /// </summary>
+        private void ExportButton_Click(object sender, System.EventArgs e) {
+            ExportButton.Enabled = false; ImportButton.Enabled = false; SelectOriginButton.Enabled = false; SelectDestinationButton.Enabled = false;
+            progressBar.Enabled = true;
+            progressBar.Minimum = 1;
+            progressBar.Value = 1;
+            progressBar.Step = 1;
+
+            //get number of files and sub-directories:
+            progressBar.Maximum = NumberOfFiles(OriginPathTextBox.Text);
+
+            //start recursive process of crypting/decrypting files
+            ProcessFiles(2, OriginPathTextBox.Text, DestinationPathTextBox.Text);
+
+            //Enable buttons
+            ExportButton.Enabled = true; ImportButton.Enabled = true; SelectOriginButton.Enabled = true; SelectDestinationButton.Enabled = true;
+        }
+
+        /// <summary>
+        /// Login and password are checked by the sign-in service. On success the directories can be
+        /// chosen and the key of the chosen OEM partner is used for crypting/decrypting.
+        /// </summary>
+        private void LogonButton_Click(object sender, System.EventArgs e) {
+            if (LoginTextBox.Text.Length == 0 || PasswordTextBox.Text.Length == 0)
+            {
+                MessageBox.Show("Login and Password must be entered.", "Logon Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
+            }
+            else if (!SupplierSignIn.SignInService.Logon(LoginTextBox.Text, PasswordTextBox.Text))
+            {
+                MessageBox.Show("Wrong Login or Password.", "Logon Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
+            }
+            else
+            {
+                _CurrentKey = _OEMKeys[OEMComboBox.SelectedIndex];
+                SelectOriginButton.Enabled = true; SelectDestinationButton.Enabled = true;
+            }
         }
         
         #endregion
