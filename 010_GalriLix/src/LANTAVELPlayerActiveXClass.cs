@@ -13,7 +13,7 @@ namespace GalriLix
     /// FControl marks it as a control meant for a host container.
     /// </summary>
     [ComImport, ComSourceInterfaces("GalriLix._DLANTAVELPlayerActiveXEvents\0\0"), Guid("410B702D-FCFC-46B7-A954-E876C84AE4C0"), TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FLicensed | TypeLibTypeFlags.FControl), ClassInterface(ClassInterfaceType.None)]
-    public class LANTAVELPlayerActiveXClass : _DLANTAVELPlayerActiveX, LANTAVELPlayerActiveX, _DLANTAVELPlayerActiveXEvents_Event
+    public partial class LANTAVELPlayerActiveXClass : _DLANTAVELPlayerActiveX, LANTAVELPlayerActiveX, _DLANTAVELPlayerActiveXEvents_Event
     {
         /// <summary>
         /// InternalCall with extern means the runtime supplies the body and forwards the call to
