@@ -11,7 +11,7 @@ namespace CloseInfoPathForm
         /// COM interop with the editor needs a single-threaded apartment.
         /// </summary>
         [STAThread]
-        public static void main(String[] cmdArgs)
+        public static void Main(String[] cmdArgs)
         {
 
             // wait till the window is active

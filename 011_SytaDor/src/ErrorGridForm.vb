@@ -41,7 +41,7 @@ Partial Public Class ErrorGridForm
             For Counter = 0 To Errors.Count - 1
 
                 Dim aItem As ListViewItem = Me.ListViewErrors.Items.Add(Errors(Counter).ShortErrorMessage)
-                aItem.SubItems.Add(Utils.GetZENMEZONodePath(Errors(Counter).Node, Nothing))
+                aItem.SubItems.Add(Utils.GetCSENodePath(Errors(Counter).Node, Nothing))
                 If Errors(Counter).Node.nodeName = "TDM_DESCRIPTION" Then
                     aItem.SubItems.Add(Errors(Counter).Node.text)
                 Else

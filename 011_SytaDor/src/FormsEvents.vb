@@ -65,7 +65,7 @@ Public Class FormsEvents
     '========================================================================================================================
 
 
-    Public Shared Sub OnStartup(ByVal app As [Application], ByVal doc As [XDocument])
+    Public Shared Sub OnStartup(ByVal app As Microsoft.Office.Interop.InfoPath.SemiTrust.Application, ByVal doc As [XDocument])
     End Sub
 
     ''' <summary>
