@@ -1143,6 +1143,18 @@ namespace ISPDS9ServerUI
         #endregion STD Methods
         #region Implementation Methods
 
+        /// <summary>
+        /// The server's settings: one key per tab under HKEY_LOCAL_MACHINE. The server reads the
+        /// authorised clients and the log options there and lists its connected clients there.
+        /// </summary>
+        private const string SuppRegKey = @"SOFTWARE\DS9Server\Supplier";
+        private const string OEMRegKey = @"SOFTWARE\DS9Server\OEM";
+
+        public Form1()
+        {
+            InitializeComponent();
+        }
+
         private void SuppButtonRemove_Click(object sender, System.EventArgs e)
         {
             if( SuppListClientAutho.SelectedItems.Count > 0 )
@@ -1179,8 +1191,9 @@ namespace ISPDS9ServerUI
             // Shift+Home is queued to whichever window has focus and runs after this handler
             // returns. It extends the selection from the last item up to the first, which is why
             // the list is focused and its last item selected beforehand. With an empty list no
-            // item is selected and the keystroke selects nothing.
-            SendKeys.Send("+{HOME}");
+            // item is selected and the keystroke selects nothing. End goes first: Mono's list
+            // view extends only from an item reached by keys or mouse, not one selected in code.
+            SendKeys.Send("{END}+{HOME}");
         }
 
         private void SuppButtonAddClients_Click(object sender, System.EventArgs e)
@@ -1230,8 +1243,8 @@ namespace ISPDS9ServerUI
                 OEMListAddFile.Items[OEMListAddFile.Items.Count-1].Selected = true;
             }
             // Same Shift+Home trick as the supplier Select All, so the Focus and last-item
-            // selection above must stay ahead of it.
-            SendKeys.Send("+{HOME}");
+            // selection above must stay ahead of it. End goes first, as there.
+            SendKeys.Send("{END}+{HOME}");
         }
 
         private void OEMButtonUnselect_Click(object sender, System.EventArgs e)
@@ -1262,6 +1275,129 @@ namespace ISPDS9ServerUI
             OEMListClientAutho_CollectionChanged();
         }
 
+        private void SuppButtonOpen_Click(object sender, System.EventArgs e)
+        {
+            if( SuppOpenFile.ShowDialog(this) == DialogResult.OK )
+            {
+                ListClients(System.IO.File.ReadAllLines(SuppOpenFile.FileName), SuppListClientFile);
+            }
+        }
+
+        private void OEMButtonOpen_Click(object sender, System.EventArgs e)
+        {
+            // The one file dialog serves both tabs.
+            if( SuppOpenFile.ShowDialog(this) == DialogResult.OK )
+            {
+                ListClients(System.IO.File.ReadAllLines(SuppOpenFile.FileName), OEMListAddFile);
+            }
+        }
+
+        private void SuppButtonAddNew_Click(object sender, System.EventArgs e)
+        {
+            SuppListClientAutho.Items.Add( new ListViewItem( new string[] { SuppMacText.Text, SuppPuIPAddressControl.Text, SuppPriIPAddressControl.Text, SuppTextComment.Text } ));
+            SuppListClientAutho_CollectionChanged();
+        }
+
+        private void OEMButtonAddClient_Click(object sender, System.EventArgs e)
+        {
+            OEMListAutho.Items.Add( new ListViewItem( new string[] { OEMMacText.Text, OEMPuIPAddressControl.Text, OEMPriIPAddressControl.Text, OEMTextBoxComment.Text } ));
+            OEMListClientAutho_CollectionChanged();
+        }
+
+        private void SuppListClientAutho_CollectionChanged()
+        {
+            SuppTextBoxAutho.Text = SuppListClientAutho.Items.Count.ToString();
+        }
+
+        private void OEMListClientAutho_CollectionChanged()
+        {
+            OEMTextBoxAutho.Text = OEMListAutho.Items.Count.ToString();
+        }
+
+        private void SuppButtonExport_Click(object sender, System.EventArgs e)
+        {
+            StoreClients(SuppRegKey, SuppListClientAutho);
+        }
+
+        private void OEMButtonExport_Click(object sender, System.EventArgs e)
+        {
+            StoreClients(OEMRegKey, OEMListAutho);
+        }
+
+        private void SuppButtonImport_Click(object sender, System.EventArgs e)
+        {
+            ListStoredClients(SuppRegKey, "AuthorizedClients", SuppListClientAutho);
+            SuppListClientAutho_CollectionChanged();
+        }
+
+        private void OEMButtonImport_Click(object sender, System.EventArgs e)
+        {
+            ListStoredClients(OEMRegKey, "AuthorizedClients", OEMListAutho);
+            OEMListClientAutho_CollectionChanged();
+        }
+
+        private void SuppUpdateConnected_Click(object sender, System.EventArgs e)
+        {
+            ListStoredClients(SuppRegKey, "ConnectedClients", SuppConnectedList);
+            SuppTextBoxConnected.Text = SuppConnectedList.Items.Count.ToString();
+        }
+
+        private void OEMUpdateButton_Click(object sender, System.EventArgs e)
+        {
+            ListStoredClients(OEMRegKey, "ConnectedClients", OEMListConnected);
+            OEMTextBoxConnected.Text = OEMListConnected.Items.Count.ToString();
+        }
+
+        private void SuppCommitLogButton_Click(object sender, System.EventArgs e)
+        {
+            RegistryKey key = Registry.LocalMachine.CreateSubKey(SuppRegKey);
+            key.SetValue("LogLoad", SuppCheckBoxLoad.Checked ? 1 : 0);
+            key.SetValue("LogSave", SuppCheckBoxSave.Checked ? 1 : 0);
+            key.Close();
+        }
+
+        /// <summary>
+        /// A client is one line of a clients file, and one string of a client list in the
+        /// settings: MAC address;public IP;private IP;comment. The comment may be left out and
+        /// may hold ';'. A line with fewer fields is not a client and is passed over.
+        /// </summary>
+        private static void ListClients(string[] lines, ListView list)
+        {
+            list.Items.Clear();
+            foreach( string line in lines )
+            {
+                string[] fields = line.Split(new char[] { ';' }, 4);
+                if( fields.Length >= 3 )
+                {
+                    list.Items.Add( new ListViewItem( new string[] { fields[0].Trim(), fields[1].Trim(), fields[2].Trim(), fields.Length > 3 ? fields[3].Trim() : "" } ));
+                }
+            }
+        }
+
+        private static void ListStoredClients(string keyName, string valueName, ListView list)
+        {
+            string[] clients = new string[0];
+            RegistryKey key = Registry.LocalMachine.OpenSubKey(keyName);
+            if( key != null )
+            {
+                clients = key.GetValue(valueName, clients) as string[];
+                key.Close();
+            }
+            ListClients(clients, list);
+        }
+
+        private static void StoreClients(string keyName, ListView list)
+        {
+            string[] clients = new string[list.Items.Count];
+            for( int i = 0; i < clients.Length; i++ )
+            {
+                ListViewItem item = list.Items[i];
+                clients[i] = item.SubItems[0].Text + ";" + item.SubItems[1].Text + ";" + item.SubItems[2].Text + ";" + item.SubItems[3].Text;
+            }
+            RegistryKey key = Registry.LocalMachine.CreateSubKey(keyName);
+            key.SetValue("AuthorizedClients", clients, RegistryValueKind.MultiString);
+            key.Close();
+        }
 
         #endregion Implementation Methods
     }
