@@ -56,7 +56,7 @@ Partial Public Class ApplicationManager
             System.GC.WaitForPendingFinalizers()
             System.GC.Collect()
             'tell com to release the reference before we unreference the object
-            Dim retval As Integer = ReleaseComObject(a)
+            Dim retval As Integer = If(IsComObject(a), ReleaseComObject(a), 0)
             a = Nothing
             CloseComposerStarter()
         End If

@@ -8,7 +8,7 @@ namespace SelsaNix {
     /// is requested on the first add and released when the helper list empties, whichever event the
     /// last removed handler belonged to.
     /// </summary>
-    internal sealed class IDocumentEvents_EventProvider : IDocumentEvents_Event, IDisposable {
+    internal sealed partial class IDocumentEvents_EventProvider : IDocumentEvents_Event, IDisposable {
         /// <summary>
         /// The container comes from the constructor and is kept for the provider's lifetime. It is
         /// queried again every time Init runs.

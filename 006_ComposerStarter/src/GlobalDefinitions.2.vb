@@ -1,7 +1,0 @@
-Module GlobalDefinitions
-    ''' <summary>
-    ''' Declared without a type, so it is an Object.
-    ''' </summary>
-    Public GSession
-
-End Module
