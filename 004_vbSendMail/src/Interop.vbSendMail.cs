@@ -62,6 +62,257 @@ namespace vbSendMail
         [DispId(1610809408)]
         [return: MarshalAs(UnmanagedType.BStr)]
         public virtual extern string GetContentType([In, MarshalAs(UnmanagedType.BStr)] string strFile, [Optional, In, Out, MarshalAs(UnmanagedType.BStr), DefaultParameterValue("application/octet-stream")] ref string strDefault);
+
+        [DispId(1745027095)]
+        public virtual extern string Subject
+        {
+            [DispId(1745027095)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+            [DispId(1745027095)]
+            [param: In, MarshalAs(UnmanagedType.BStr)]
+            set;
+        }
+
+        [DispId(1745027094)]
+        public virtual extern string From
+        {
+            [DispId(1745027094)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+            [DispId(1745027094)]
+            [param: In, MarshalAs(UnmanagedType.BStr)]
+            set;
+        }
+
+        [DispId(1745027093)]
+        public virtual extern string FromDisplayName
+        {
+            [DispId(1745027093)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+            [DispId(1745027093)]
+            [param: In, MarshalAs(UnmanagedType.BStr)]
+            set;
+        }
+
+        [DispId(1745027092)]
+        public virtual extern string CcDisplayName
+        {
+            [DispId(1745027092)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+            [DispId(1745027092)]
+            [param: In, MarshalAs(UnmanagedType.BStr)]
+            set;
+        }
+
+        [DispId(1745027091)]
+        public virtual extern string CcRecipient
+        {
+            [DispId(1745027091)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+            [DispId(1745027091)]
+            [param: In, MarshalAs(UnmanagedType.BStr)]
+            set;
+        }
+
+        [DispId(1745027090)]
+        public virtual extern ENCODE_METHOD EncodeType
+        {
+            [DispId(1745027090)]
+            get;
+            [DispId(1745027090)]
+            [param: In]
+            set;
+        }
+
+        [DispId(1745027089)]
+        public virtual extern string Recipient
+        {
+            [DispId(1745027089)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+            [DispId(1745027089)]
+            [param: In, MarshalAs(UnmanagedType.BStr)]
+            set;
+        }
+
+        [DispId(1745027088)]
+        public virtual extern string RecipientDisplayName
+        {
+            [DispId(1745027088)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+            [DispId(1745027088)]
+            [param: In, MarshalAs(UnmanagedType.BStr)]
+            set;
+        }
+
+        [DispId(1745027087)]
+        public virtual extern string ReplyToAddress
+        {
+            [DispId(1745027087)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+            [DispId(1745027087)]
+            [param: In, MarshalAs(UnmanagedType.BStr)]
+            set;
+        }
+
+        [DispId(1745027086)]
+        public virtual extern string Message
+        {
+            [DispId(1745027086)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+            [DispId(1745027086)]
+            [param: In, MarshalAs(UnmanagedType.BStr)]
+            set;
+        }
+
+        [DispId(1745027084)]
+        public virtual extern int SMTPPort
+        {
+            [DispId(1745027084)]
+            get;
+            [DispId(1745027084)]
+            [param: In]
+            set;
+        }
+
+        [DispId(1745027083)]
+        public virtual extern VALIDATE_METHOD EmailAddressValidation
+        {
+            [DispId(1745027083)]
+            get;
+            [DispId(1745027083)]
+            [param: In]
+            set;
+        }
+
+        [DispId(1745027082)]
+        public virtual extern VALIDATE_HOST_METHOD SMTPHostValidation
+        {
+            [DispId(1745027082)]
+            get;
+            [DispId(1745027082)]
+            [param: In]
+            set;
+        }
+
+        [DispId(1745027081)]
+        public virtual extern string Attachment
+        {
+            [DispId(1745027081)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+            [DispId(1745027081)]
+            [param: In, MarshalAs(UnmanagedType.BStr)]
+            set;
+        }
+
+        [DispId(1745027080)]
+        public virtual extern int ConnectTimeout
+        {
+            [DispId(1745027080)]
+            get;
+            [DispId(1745027080)]
+            [param: In]
+            set;
+        }
+
+        [DispId(1745027079)]
+        public virtual extern int MessageTimeout
+        {
+            [DispId(1745027079)]
+            get;
+            [DispId(1745027079)]
+            [param: In]
+            set;
+        }
+
+        [DispId(1745027078)]
+        public virtual extern int ConnectRetry
+        {
+            [DispId(1745027078)]
+            get;
+            [DispId(1745027078)]
+            [param: In]
+            set;
+        }
+
+        [DispId(1745027077)]
+        public virtual extern bool PersistentSettings
+        {
+            [DispId(1745027077)]
+            get;
+            [DispId(1745027077)]
+            [param: In]
+            set;
+        }
+
+        [DispId(1745027076)]
+        public virtual extern string Username
+        {
+            [DispId(1745027076)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+            [DispId(1745027076)]
+            [param: In, MarshalAs(UnmanagedType.BStr)]
+            set;
+        }
+
+        [DispId(1745027075)]
+        public virtual extern string Password
+        {
+            [DispId(1745027075)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+            [DispId(1745027075)]
+            [param: In, MarshalAs(UnmanagedType.BStr)]
+            set;
+        }
+
+        [DispId(1745027074)]
+        public virtual extern bool UseAuthentication
+        {
+            [DispId(1745027074)]
+            get;
+            [DispId(1745027074)]
+            [param: In]
+            set;
+        }
+
+        [DispId(1745027073)]
+        public virtual extern string ContentBase
+        {
+            [DispId(1745027073)]
+            [return: MarshalAs(UnmanagedType.BStr)]
+            get;
+            [DispId(1745027073)]
+            [param: In, MarshalAs(UnmanagedType.BStr)]
+            set;
+        }
+
+        [DispId(1745027072)]
+        public virtual extern bool AsHTML
+        {
+            [DispId(1745027072)]
+            get;
+            [DispId(1745027072)]
+            [param: In]
+            set;
+        }
+
+        public virtual extern event __clsSendMail_SendSuccesfulEventHandler SendSuccesful;
+
+        public virtual extern event __clsSendMail_SendFailedEventHandler SendFailed;
+
+        public virtual extern event __clsSendMail_StatusEventHandler Status;
+
+        public virtual extern event __clsSendMail_ProgressEventHandler Progress;
     }
 
     /// <summary>

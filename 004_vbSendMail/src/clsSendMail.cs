@@ -13,7 +13,7 @@ namespace vbSendMail
 	[ComImport]
 	[TypeLibType(TypeLibTypeFlags.FHidden)]
 	[Guid("95FAF493-3FB1-11D4-B1B5-00105AA5CCFF")]
-	public interface clsSendMail
+	public interface clsSendMail : __clsSendMail_Event
 	{
 		/// <summary>
 		/// Shutdown is a method with its own DispId, separate from the property ids below; it is

@@ -27,4 +27,26 @@ Public Class Sendmail
         SendError = False
     End Sub
 
+    ''' <summary>
+    ''' Creates the mail component, sets it from the fields and sends; the component reports the
+    ''' outcome through SendSuccesful or SendFailed.
+    ''' </summary>
+    Public Sub Send()
+        Mail = CreateObject("vbSendMail.clsSendMail")
+        AddHandler Mail.SendFailed, AddressOf Mail_SendFailed
+        AddHandler Mail.SendSuccesful, AddressOf Mail_SendSuccesful
+
+        Mail.set_SMTPHost(SMTPServer)
+        Mail.From = FromAddress
+        Mail.FromDisplayName = FromName
+        Mail.Recipient = ToAddress
+        Mail.RecipientDisplayName = ToName
+        Mail.Subject = Subject
+        Mail.Message = Body
+        Mail.Attachment = Attachment
+        Mail.Username = UserName
+        Mail.Password = Password
+        Mail.Send()
+    End Sub
+
 End Class
