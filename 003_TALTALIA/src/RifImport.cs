@@ -7,6 +7,8 @@ using System.Drawing;
 using System.IO;
 using System.Text;
 using System.Windows.Forms;
+using System.Xml;
+using System.Xml.Xsl;
 
 namespace TALTALIA
 {
@@ -125,6 +127,169 @@ namespace TALTALIA
 
         }
 
+
+        #endregion
+
+        #region Import
+
+        /// <summary>
+        /// Asks for a RIF file, reads it through the XSL into a SESSION document, shows its
+        /// requirements in the merge tree and, when the user applies, carries out the choices.
+        /// </summary>
+        public static void RunRifImport(SmSession smSession, SmRecList.ISmRecordList smRecList)
+        {
+            string rifFile = ToolBox.OpenFileDialog("RIF file to import", "RIF files (*.rif;*.xml)|*.rif;*.xml|All files (*.*)|*.*", false)[0];
+            if (string.IsNullOrEmpty(rifFile))
+            {
+                return;
+            }
+
+            // The XSL ships beside the add-in.
+            string xslFile = Path.Combine(Path.GetDirectoryName(typeof(RifImport).Assembly.Location), XSL_FILENAME);
+            XslCompiledTransform xslTransform = new XslCompiledTransform();
+            xslTransform.Load(xslFile);
+            XmlDocument sessionDocument = new XmlDocument();
+            using (StreamReader rifReader = new StreamReader(rifFile, ENCODING_RIF))
+            using (XmlReader rifXmlReader = XmlReader.Create(rifReader))
+            using (MemoryStream sessionStream = new MemoryStream())
+            {
+                xslTransform.Transform(rifXmlReader, null, sessionStream);
+                sessionStream.Position = 0;
+                sessionDocument.Load(sessionStream);
+            }
+            if (DEBUG_MODE)
+            {
+                sessionDocument.Save(Path.Combine(TEMP_PATH, Path.GetFileNameWithoutExtension(XSL_FILENAME) + ".xml"));
+            }
+
+            // Requirements first: the links look their ends up in the store.
+            DetachedObjectStore detachedObjectStore = new DetachedObjectStore();
+            foreach (XmlNode reqNode in sessionDocument.SelectNodes(XPATH_SELECTREQUIREMENTS))
+            {
+                detachedObjectStore.AddObject(new DetachedReqObject(smSession, reqNode));
+            }
+            foreach (XmlNode hLinkNode in sessionDocument.SelectNodes(XPATH_SELECTHIERARCHICALLINKS))
+            {
+                detachedObjectStore.AddObject(new DetachedHierLink(smSession, hLinkNode, detachedObjectStore));
+            }
+            foreach (XmlNode lLinkNode in sessionDocument.SelectNodes(XPATH_SELECTLOGICALLINKS))
+            {
+                detachedObjectStore.AddObject(new DetachedLogLink(smSession, lLinkNode, detachedObjectStore));
+            }
+
+            MergeForm mergeForm = new MergeForm(smSession);
+            FillStateImageList(smSession, mergeForm.StateImageList);
+            FillClassImageList(smSession, mergeForm.ClassImageList);
+            mergeForm.RootReqObjects = GetRootReqList(detachedObjectStore);
+            if (mergeForm.ShowDialog() == DialogResult.OK)
+            {
+                ApplyMergeObjects(smSession, mergeForm.GetMergeObjectList());
+            }
+        }
+
+        /// <summary>
+        /// Carries out the choices: the tree's order puts parents before their children; logical
+        /// links come after all the requirements they join.
+        /// </summary>
+        private static void ApplyMergeObjects(SmSession smSession, List<MergeObject> mergeObjects)
+        {
+            SMTTools smtTools = new SMTTools(smSession);
+            Dictionary<DetachedReqObject, ISmObject> createdObjects = new Dictionary<DetachedReqObject, ISmObject>();
+            short logicalLinkClassId = ToolBox.ClassIDFromClassName(smSession, Application.LINKNAME_REQUIREMENTS_REQUIREMENTS);
+
+            foreach (bool logical in new bool[] { false, true })
+            {
+                foreach (MergeObject mergeObject in mergeObjects)
+                {
+                    if ((mergeObject.p_LinkObject is DetachedLogLink) != logical)
+                    {
+                        continue;
+                    }
+                    DetachedReqObject reqObject = mergeObject.TargetObject;
+                    DetachedLogLink logLink = mergeObject.p_LinkObject as DetachedLogLink;
+                    DetachedHierLink hierLink = mergeObject.p_LinkObject as DetachedHierLink;
+                    switch (mergeObject.MergeChoice)
+                    {
+                        case PossibleChoice.Create:
+                            if (logLink != null)
+                            {
+                                FindSmObject(smSession, createdObjects, logLink.ReqObject1).LinkOneLevelEx(logicalLinkClassId,
+                                    FindSmObject(smSession, createdObjects, logLink.ReqObject2), null, smSession.ObjectStore.DefaultBehavior);
+                                break;
+                            }
+                            ISmObject newObject = smtTools.CreateNewSmObject(ToolBox.ClassIDFromClassName(smSession, reqObject.p_ClassName));
+                            foreach (KeyValuePair<string, string> attribute in reqObject.Attributes)
+                            {
+                                ToolBox.FillAttributeInObject(ref newObject, attribute.Key, attribute.Value);
+                            }
+                            smtTools.InsertSmObject(newObject);
+                            createdObjects[reqObject] = newObject;
+                            // A root stays without a parent: its hierarchical paths start with it.
+                            if (hierLink != null)
+                            {
+                                smtTools.HierarchicalLinkObjectToCaptureModule(newObject, FindSmObject(smSession, createdObjects, hierLink.ParentReqObject));
+                            }
+                            break;
+
+                        case PossibleChoice.Merge:
+                        case PossibleChoice.OverWrite:
+                            // Merge writes the attributes the RIF carries; OverWrite all of them,
+                            // emptying those the RIF does not carry.
+                            ISmObject smObject = FindSmObject(smSession, createdObjects, reqObject);
+                            for (int i = 0; i < smObject.SmClass.Attributes.Count; i++)
+                            {
+                                string attributeName = smObject.SmClass.Attributes[i].Name;
+                                string attributeValue;
+                                if (reqObject.Attributes.TryGetValue(attributeName, out attributeValue))
+                                {
+                                    ToolBox.FillAttributeInObject(ref smObject, attributeName, attributeValue);
+                                }
+                                else if (mergeObject.MergeChoice == PossibleChoice.OverWrite)
+                                {
+                                    ToolBox.FillAttributeInObject(ref smObject, attributeName, string.Empty);
+                                }
+                            }
+                            smObject.UpdateEx(smSession.ObjectStore.DefaultBehavior);
+                            break;
+
+                        case PossibleChoice.Unlink:
+                            if (logLink != null)
+                            {
+                                FindSmObject(smSession, createdObjects, logLink.ReqObject1).UnLinkEx(logicalLinkClassId,
+                                    FindSmObject(smSession, createdObjects, logLink.ReqObject2), smSession.ObjectStore.DefaultBehavior);
+                            }
+                            else
+                            {
+                                ISmObject childObject = FindSmObject(smSession, createdObjects, hierLink.ChildReqObject);
+                                FindSmObject(smSession, createdObjects, hierLink.ParentReqObject).UnLinkEx(childObject.SmClass.DefaultHierachicalClassId,
+                                    childObject, smSession.ObjectStore.DefaultBehavior);
+                            }
+                            break;
+
+                        case PossibleChoice.KeepUnchanged:
+                            break;
+                    }
+                }
+            }
+        }
+
+        /// <summary>
+        /// The SmarTeam object of a requirement: the one created by this import, else the one in
+        /// the database.
+        /// </summary>
+        private static ISmObject FindSmObject(SmSession smSession, Dictionary<DetachedReqObject, ISmObject> createdObjects, DetachedReqObject reqObject)
+        {
+            ISmObject smObject;
+            if (!createdObjects.TryGetValue(reqObject, out smObject))
+            {
+                smObject = reqObject.CheckDbExistence(smSession);
+            }
+            if (smObject == null)
+            {
+                throw new Exception("The requirement '" + reqObject.p_CseRifPrimaryKey + "' could not be found in SmarTeam.");
+            }
+            return smObject;
+        }
 
         #endregion
 

@@ -23,6 +23,8 @@ namespace TALTALIA.Objects
 
         private string _ReqName;
         private string _ReqID;
+        // Set while this object's paths are being walked: a walk that comes back to it is a cycle.
+        private bool _walkingPaths;
 
         #endregion
 
@@ -188,6 +190,11 @@ namespace TALTALIA.Objects
             char separator = '/';
             List<string> upHierPaths = new List<string>();
 
+            if (_walkingPaths)
+            {
+                return upHierPaths;
+            }
+            _walkingPaths = true;
             if (this.ParentHLinks.Count > 0)
             {
                 foreach (DetachedHierLink parentHLink in this.ParentHLinks)
@@ -210,6 +217,7 @@ namespace TALTALIA.Objects
                 // An object with no parent links is a root, so its only path is its own key.
                 upHierPaths.Add(this.p_CseRifPrimaryKey);
             }
+            _walkingPaths = false;
 
             return upHierPaths;
         }
