@@ -6,9 +6,10 @@ cd "$(dirname "$0")"
 RUNNER=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 export MONO_IOMAP=all
 if [ -z "$DISPLAY" ]; then
-  Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &
+  n=99; while [ -e /tmp/.X$n-lock ]; do n=$((n-1)); done
+  Xvfb :$n -screen 0 1280x1024x24 >/dev/null 2>&1 &
   XVFB=$!
-  export DISPLAY=:99
+  export DISPLAY=:$n
   trap 'kill $XVFB 2>/dev/null' EXIT
   sleep 1
 fi
