@@ -409,28 +409,28 @@ Module modMain
             If oSmSession.Database.DatabaseType = 4 Then
                 ' The *= form is an outer join, so tasks without an assigned user are kept and
                 ' their CN_RELUSER_ID comes back null. The project-user link may hold the project
-                ' on either end, hence the two alternatives. CN_LINK_TYPE keeps only links of the
-                ' PM role.
+                ' on either end, hence the two alternatives, each taking the PM C from the other
+                ' end. CN_LINK_TYPE keeps only links of the PM role.
                 oSimpleQuery.SelectStatement = "SELECT C.OBJECT_ID, A." & s18 & ", " & _
                     " A.OBJECT_ID AS PMSOBJECTID, A.CLASS_ID AS PMSCLASSID, A.CN_PROGRESS, A.CN_PLAN_END, A.CN_RESULT_END, C.LOGIN, C.USER_EMAIL, " & _
-                    " B.CN_RELUSER_ID, D." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & _
+                    " B.CN_RELUSER_ID, D." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", D." & s22 & _
                     " FROM " & oTask.TableName & " A, PMS_TASKUSER B, " & oUserClass.TableName & " C, " & oPrjClass.TableName & " D, " & oLinkClass.TableName & " F " & _
                     " WHERE A.CN_PLAN_END < GETDATE() AND NOT (A.CN_RESULT_END IS NOT NULL AND A.CN_PROGRESS >= 100) AND " & _
                     " A.OBJECT_ID *=B.CN_TASK_ID AND A.CN_PROJECT_ID = D.OBJECT_ID AND  " & _
-                    "((D.OBJECT_ID = F.OBJECT_ID1 AND F.CLASS_ID1 = " & oLeafClass.ClassId & _
-                    ") OR (D.OBJECT_ID = F.OBJECT_ID2 AND F.CLASS_ID2 = " & oLeafClass.ClassId & "))  AND F.CN_LINK_TYPE = " & sLt.ItemByUniqueName(CommonModule2.GetUserRole(CommonModule2.UserRole.PM)).Id & _
+                    "((D.OBJECT_ID = F.OBJECT_ID1 AND F.CLASS_ID1 = " & oLeafClass.ClassId & " AND C.OBJECT_ID = F.OBJECT_ID2" & _
+                    ") OR (D.OBJECT_ID = F.OBJECT_ID2 AND F.CLASS_ID2 = " & oLeafClass.ClassId & " AND C.OBJECT_ID = F.OBJECT_ID1))  AND F.CN_LINK_TYPE = " & sLt.ItemByUniqueName(CommonModule2.GetUserRole(CommonModule2.UserRole.PM)).Id & _
                     " AND A.CLASS_ID = " & oTaskClass.ClassId & " ORDER BY C.OBJECT_ID, A.OBJECT_ID"
             ElseIf oSmSession.Database.DatabaseType = 2 Then
                 ' The inner select does the same outer join in ANSI form, so the outer query reads
                 ' CN_RELUSER_ID from the derived table A.
                 oSimpleQuery.SelectStatement = "SELECT C.OBJECT_ID, A." & s18 & ", " & _
                      " A.OBJECT_ID AS PMSOBJECTID, A.CLASS_ID AS PMSCLASSID, A.CN_PROGRESS, A.CN_PLAN_END, A.CN_RESULT_END, C.LOGIN, C.USER_EMAIL, " & _
-                     " A.CN_RELUSER_ID, D." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & _
+                     " A.CN_RELUSER_ID, D." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", D." & s22 & _
                      " FROM " & oUserClass.TableName & " C, " & oPrjClass.TableName & " D, " & oLinkClass.TableName & " F , " & _
                      "(select A.CLASS_ID, A.OBJECT_ID, A.CN_PROJECT_ID, A." & s18 & ", A.CN_PROGRESS, A.CN_PLAN_END, A.CN_RESULT_END, B.CN_RELUSER_ID FROM " & oTask.TableName & " A LEFT OUTER JOIN PMS_TASKUSER B on A.OBJECT_ID =B.CN_TASK_ID ) A " & _
                      " WHERE A.CN_PLAN_END < SYSDATE AND NOT (A.CN_RESULT_END IS NOT NULL AND A.CN_PROGRESS >= 100) AND " & _
-                     " A.CN_PROJECT_ID = D.OBJECT_ID AND  ((D.OBJECT_ID = F.OBJECT_ID1 AND F.CLASS_ID1 = " & oLeafClass.ClassId & _
-                     ") OR (D.OBJECT_ID = F.OBJECT_ID2 AND F.CLASS_ID2 = " & oLeafClass.ClassId & "))  AND F.CN_LINK_TYPE = " & sLt.ItemByUniqueName(CommonModule2.GetUserRole(CommonModule2.UserRole.PM)).Id & _
+                     " A.CN_PROJECT_ID = D.OBJECT_ID AND  ((D.OBJECT_ID = F.OBJECT_ID1 AND F.CLASS_ID1 = " & oLeafClass.ClassId & " AND C.OBJECT_ID = F.OBJECT_ID2" & _
+                     ") OR (D.OBJECT_ID = F.OBJECT_ID2 AND F.CLASS_ID2 = " & oLeafClass.ClassId & " AND C.OBJECT_ID = F.OBJECT_ID1))  AND F.CN_LINK_TYPE = " & sLt.ItemByUniqueName(CommonModule2.GetUserRole(CommonModule2.UserRole.PM)).Id & _
                      " AND A.CLASS_ID = " & oTaskClass.ClassId & " ORDER BY C.OBJECT_ID, A.OBJECT_ID"
             End If
 

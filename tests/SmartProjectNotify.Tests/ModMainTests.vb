@@ -35,16 +35,15 @@ Public Class ModMainTests
             Assert.Contains("Task Name    : Test prototype" & vbCrLf & "Progress Ratio : 100", phase2.First().Body)
             Assert.Contains("Task Name    : Build prototype" & vbCrLf & "Progress Ratio : 60", phase2.Last().Body)
 
-            ' Phase 3: the delayed tasks of the projects that have a PM, with their owners. The given
-            ' query joins no user to the PM link, so every user of the vault gets the list.
+            ' Phase 3: to each project's PM (either end of the link), the project's delayed tasks with
+            ' their owners; a member (alice on PRJ-001) gets none.
             Dim phase3 = sink.Mails.Where(Function(m) m.Body.StartsWith("Following tasks are being delayed." & vbCrLf & "Please check owner and task."))
-            Dim phase3Recipients = phase3.Select(Function(m) m.Recipient).ToArray()
-            Assert.Equal(phase3Recipients.Distinct().Count(), phase3Recipients.Length)
-            Assert.Subset(New HashSet(Of String)(phase3Recipients), New HashSet(Of String)({"carol@localhost", "dave@localhost", "jobuser@localhost", "alice@localhost"}))
-            Dim carol = Body(sink, delayed, "carol@localhost")
-            Assert.Contains("Task Name    : Build prototype" & vbCrLf & "Owner          : bob - Bob", carol)
+            Assert.Equal({"carol@localhost", "dave@localhost"}, phase3.Select(Function(m) m.Recipient))
+            Dim carol = phase3.First().Body
+            Assert.Contains("Project Name : Website Relaunch" & vbCrLf & "Task Name    : Build prototype" & vbCrLf & "Owner          : bob - Bob", carol)
             Assert.Contains("Task Name    : Test prototype" & vbCrLf & "Owner          : alice - Alice", carol)
-            Assert.Contains("Task Name    : Train staff" & vbCrLf & "Owner          : No assigned user", carol)
+            Assert.DoesNotContain("Train staff", carol)
+            Assert.Contains("Project Name : Plant Upgrade" & vbCrLf & "Task Name    : Train staff" & vbCrLf & "Owner          : No assigned user", phase3.Last().Body)
 
             ' A finished task and a task of another class are never mailed.
             Assert.DoesNotContain(sink.Mails, Function(m) m.Body.Contains("Install machines") OrElse m.Body.Contains("Prototype approved"))
