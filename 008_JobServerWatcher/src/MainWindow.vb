@@ -28,7 +28,11 @@ Public Class MainWindow
 #Region "Sub StartButton"
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartButton.Click
         ' The text is converted implicitly to milliseconds. A non-numeric or non-positive value
-        ' makes this assignment throw.
+        ' is refused, and watching does not start.
+        If Not IsNumeric(TimerIntervall.Text) OrElse Val(TimerIntervall.Text) <= 0 Then
+            MsgBox("Timer Intervall must be a positive number of milliseconds.")
+            Exit Sub
+        End If
         WatchTimer.Interval = TimerIntervall.Text
         WatchTimer.Enabled = True
         StopButton.Enabled = True
@@ -163,37 +167,41 @@ Public Class MainWindow
         Dim el As New EventLog()
 
         ' Stopping the timer keeps a slow kill-and-restart from overlapping the next tick. The
-        ' Start at the end then counts a full interval from the end of this check.
+        ' Start at the end, reached also when the check fails, then counts a full interval from
+        ' the end of this check.
         WatchTimer.Stop()
-        If Not EventLog.SourceExists("JobServerWatcher") Then
-            EventLog.CreateEventSource("JobServerWatcher", "JobServerWatcher Log")
-        End If
+        Try
+            If Not EventLog.SourceExists("JobServerWatcher") Then
+                EventLog.CreateEventSource("JobServerWatcher", "JobServerWatcher Log")
+            End If
 
 
-        el.Source = "JobServerWatcher"
+            el.Source = "JobServerWatcher"
 
-        ' GetProcessesByName takes the name without ".exe", and any instance counts as running.
-        If Process.GetProcessesByName("AutomationServer").Length > 0 Then
-            IsRunning = True
-        End If
+            ' GetProcessesByName takes the name without ".exe", and any instance counts as running.
+            If Process.GetProcessesByName("AutomationServer").Length > 0 Then
+                IsRunning = True
+            End If
 
-        ' The listed helpers are killed and waited for before the server is launched.
-        If Not (IsRunning) Then
-            'write to eventlog
-            EventLog.WriteEntry("JobServerWatcher Log", "This is log on " & TimeOfDay & " JobServer ist nicht aktiv", EventLogEntryType.Information)
+            ' The listed helpers are killed and waited for before the server is launched.
+            If Not (IsRunning) Then
+                'write to eventlog
+                EventLog.WriteEntry("JobServerWatcher Log", "This is log on " & TimeOfDay & " JobServer ist nicht aktiv", EventLogEntryType.Information)
 
-            'Kill all other processes
-            KillAllProcs()
-            'start the JobServer
-            StartAutomationServer()
-        Else
-            ' Check now if ncurrent passed all Processes still are in LIFESPAN (determined by the last Lifesign of the Automationserver )
-            ' They should not take more than Xmin
+                'Kill all other processes
+                KillAllProcs()
+                'start the JobServer
+                StartAutomationServer()
+            Else
+                ' Check now if ncurrent passed all Processes still are in LIFESPAN (determined by the last Lifesign of the Automationserver )
+                ' They should not take more than Xmin
 
-            CheckLifeSpan()
-        End If
+                CheckLifeSpan()
+            End If
 
-        WatchTimer.Start()
+        Finally
+            WatchTimer.Start()
+        End Try
     End Sub
 #End Region
 #Region "Start the AutomationServer"

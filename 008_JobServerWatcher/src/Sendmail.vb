@@ -18,12 +18,12 @@ Public Class Sendmail
     ''' Shows the failure in a message box, which blocks until dismissed, and records it in
     ''' SendError.
     ''' </summary>
-    Public Sub Mail_SendFailed(ByRef Explanation As String)
+    Public Sub Mail_SendFailed(ByRef Explanation As String) Handles Mail.SendFailed
         MsgBox("Mail send failed:" & Explanation)
         SendError = True
     End Sub
 
-    Private Sub Mail_SendSuccesful()
+    Private Sub Mail_SendSuccesful() Handles Mail.SendSuccesful
         SendError = False
     End Sub
 
@@ -33,8 +33,6 @@ Public Class Sendmail
     ''' </summary>
     Public Sub Send()
         Mail = CreateObject("vbSendMail.clsSendMail")
-        AddHandler Mail.SendFailed, AddressOf Mail_SendFailed
-        AddHandler Mail.SendSuccesful, AddressOf Mail_SendSuccesful
 
         Mail.set_SMTPHost(SMTPServer)
         Mail.From = FromAddress

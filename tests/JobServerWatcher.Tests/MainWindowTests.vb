@@ -94,6 +94,19 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub ATickThatFailsKeepsWatching()
+        WriteIni(100, Date.Now, "")
+        Using form As New MainWindow()
+            form.Show()
+            ' With no server running, each tick starts it from beside the test runner, which has
+            ' none: that start fails, and the next tick tries again.
+            form.StartButton.PerformClick()
+            Assert.True(WaitFor(Function() LogText().Split({"Starting AutomationServer as"}, StringSplitOptions.None).Length > 2))
+            form.WatchTimer.Stop()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TestKillAndRestartKillsMailsAndStartsTheServer()
         Dim listed = Sleeper()
         WriteIni(30000, Date.Now, "admin@localhost", ProcName(listed))
@@ -124,33 +137,21 @@ Public Class MainWindowTests
                 Assert.Contains("From: watcher@localhost", sink.Received.Result)
                 Assert.Contains("To: admin@localhost", sink.Received.Result)
             End Using
-            ' No server listens now: the message box tells why, and is closed here.
-            Dim shown As String = Nothing
-            Using closer As New Windows.Forms.Timer() With {.Interval = 50}
-                AddHandler closer.Tick,
-                    Sub()
-                        Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
-                        If box IsNot Nothing Then
-                            shown = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)
-                            box.Close()
-                        End If
-                    End Sub
-                closer.Start()
-                form.SendErrorMToolStripMenuItem.PerformClick()
-            End Using
+            ' No server listens now: the message box tells why.
+            Dim shown = MessageShown(Sub() form.SendErrorMToolStripMenuItem.PerformClick())
             Assert.Equal("Mail send failed:Connection refused", shown)
         End Using
     End Sub
 
     <Fact>
-    Public Sub ANonNumericOrNonPositiveIntervalRaisesTheCodesError()
+    Public Sub ANonNumericOrNonPositiveIntervalIsRefused()
         WriteIni(30000, Date.Now, "")
         Using form As New MainWindow()
             form.Show()
-            form.TimerIntervall.Text = "soon"
-            Assert.Throws(Of InvalidCastException)(Sub() form.StartButton.PerformClick())
-            form.TimerIntervall.Text = "0"
-            Assert.Throws(Of ArgumentException)(Sub() form.StartButton.PerformClick())
+            For Each interval In {"soon", "0"}
+                form.TimerIntervall.Text = interval
+                Assert.Equal("Timer Intervall must be a positive number of milliseconds.", MessageShown(Sub() form.StartButton.PerformClick()))
+            Next
             Assert.False(form.WatchTimer.Enabled)
         End Using
     End Sub

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports System.Runtime.InteropServices
 Imports System.Threading
 
@@ -47,6 +48,24 @@ Friend Module Watch
             Thread.Sleep(20)
         Loop
         Return True
+    End Function
+
+    ''' <summary>Runs action and gives the text of the message box that it shows, closing the box.</summary>
+    Public Function MessageShown(action As Action) As String
+        Dim shown As String = Nothing
+        Using closer As New Windows.Forms.Timer() With {.Interval = 50}
+            AddHandler closer.Tick,
+                Sub()
+                    Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                    If box IsNot Nothing Then
+                        shown = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)
+                        box.Close()
+                    End If
+                End Sub
+            closer.Start()
+            action()
+        End Using
+        Return shown
     End Function
 
     Private Declare Function XOpenDisplay Lib "libX11.so.6" (name As IntPtr) As IntPtr
