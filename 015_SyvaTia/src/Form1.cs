@@ -316,8 +316,9 @@ namespace SyvaTia
                 else
                 {
                     // The trailing separator keeps a sibling folder from matching. With origin
-                    // C:\Data, C:\Data\Out is rejected but C:\Data2 is allowed.
-                    string MaskSubDirTo = OriginPathTextBox.Text + Path.DirectorySeparatorChar;
+                    // C:\Data, C:\Data\Out is rejected but C:\Data2 is allowed; a root such as C:\
+                    // already ends with it.
+                    string MaskSubDirTo = OriginPathTextBox.Text.TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
                     if (DestinationPathTextBox.Text.Contains(MaskSubDirTo))
                     {
                         ExportButton.Enabled = false; ImportButton.Enabled = false;
@@ -352,7 +353,7 @@ namespace SyvaTia
                 }
                 else
                 {
-                    string MaskSubDirTo = OriginPathTextBox.Text + Path.DirectorySeparatorChar;
+                    string MaskSubDirTo = OriginPathTextBox.Text.TrimEnd(Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
                     if (DestinationPathTextBox.Text.Contains(MaskSubDirTo))
                     {
                         ExportButton.Enabled = false; ImportButton.Enabled = false;

@@ -151,6 +151,9 @@ public class Form1Tests : IDisposable
             Assert.Equal(new[] { "Input Error" }, Choose(form, origin, Path.Combine(origin, "out")));
             Assert.False(Field<Button>(form, "ExportButton").Enabled || Field<Button>(form, "ImportButton").Enabled);
 
+            Assert.Equal(new[] { "Input Error" }, Choose(form, Path.GetPathRoot(origin), origin));
+            Assert.False(Field<Button>(form, "ExportButton").Enabled || Field<Button>(form, "ImportButton").Enabled);
+
             Assert.Empty(Choose(form, origin, Tree("data2")));
             Assert.True(Field<Button>(form, "ExportButton").Enabled && Field<Button>(form, "ImportButton").Enabled);
         }
