@@ -278,7 +278,21 @@ namespace vbSendMail {
             m_ConnectionPointContainer = ((System.Runtime.InteropServices.ComTypes.IConnectionPointContainer)(ObjectWithEvents));
         }
         
+        /// <summary>
+        /// Unadvises every sink still advised and releases the connection point, as the last
+        /// remove does.
+        /// </summary>
         public void Dispose() {
+            lock(this) {
+                if ((m_ConnectionPoint != null)) {
+                    foreach (__clsSendMail_SinkHelper TempSinkHelper in m_aEventSinkHelpers) {
+                        m_ConnectionPoint.Unadvise(TempSinkHelper.m_dwCookie);
+                    }
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
+                    m_ConnectionPoint = null;
+                    m_aEventSinkHelpers = null;
+                }
+            }
         }
     }
     #endregion

@@ -389,11 +389,29 @@ namespace SelsaNix
         }
 
         /// <summary>
-        /// This only suppresses finalization. Unadvising sinks and releasing the connection point
-        /// happen solely in the remove accessors.
+        /// Unadvises every sink still advised and releases the connection point, as the remove
+        /// accessors do when the last sink goes, then suppresses finalization.
         /// </summary>
         public void Dispose()
         {
+            System.Threading.Monitor.Enter(this);
+            try
+            {
+                if (this.m_ConnectionPoint != null)
+                {
+                    foreach (IApplicationEvents_SinkHelper helper in this.m_aEventSinkHelpers)
+                    {
+                        this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
+                    }
+                    Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                    this.m_ConnectionPoint = null;
+                    this.m_aEventSinkHelpers = null;
+                }
+            }
+            finally
+            {
+                System.Threading.Monitor.Exit(this);
+            }
             GC.SuppressFinalize(this);
         }
     }

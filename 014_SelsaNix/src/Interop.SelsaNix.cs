@@ -1344,10 +1344,24 @@ namespace SelsaNix {
             this.m_ConnectionPointContainer = ((System.Runtime.InteropServices.ComTypes.IConnectionPointContainer)(container));
         }
         /// <summary>
-        /// Only suppresses finalization. It does not unadvise sinks or release the connection
-        /// point; those happen only in the remove methods when the last handler goes.
+        /// Unadvises every sink still advised and releases the connection point, as the remove
+        /// methods do when the last handler goes, then suppresses finalization.
         /// </summary>
         public void Dispose() {
+            Monitor.Enter(this);
+            try {
+                if ((this.m_ConnectionPoint != null)) {
+                    foreach (IDocumentEvents_SinkHelper helperItem in this.m_aEventSinkHelpers) {
+                        this.m_ConnectionPoint.Unadvise(helperItem.m_dwCookie);
+                    }
+                    Marshal.ReleaseComObject(this.m_ConnectionPoint);
+                    this.m_ConnectionPoint = null;
+                    this.m_aEventSinkHelpers = null;
+                }
+            }
+            finally {
+                Monitor.Exit(this);
+            }
             GC.SuppressFinalize(((Object)(this)));
         }
     }

@@ -1,3 +1,4 @@
+using System;
 using System.Collections.Generic;
 using System.IO;
 using SelsaNix;
@@ -45,6 +46,27 @@ public class EventProviderTests
         kept.Close(true);
         Assert.Equal(new[] { kept }, closed);
         Assert.Null(composer.GetActiveDocument());
+        File.Delete(file);
+    }
+
+    [Fact]
+    public void DisposedProvidersUnadviseTheirSinks()
+    {
+        var file = Path.GetTempFileName();
+        var composer = new ApplicationClass();
+        var opened = new List<string>();
+        var closed = new List<Document>();
+        composer.OpenDocument += (sender, document) => opened.Add(document.FileName);
+        var kept = (DocumentClass)composer.Open(file);
+        kept.CloseDocument += closed.Add;
+        // Mono refuses Marshal.ReleaseComObject for the stand-ins' managed connection points.
+        ComEvents.ConnectionPointContainer.Remove(((IDisposable)composer.Provider<IApplicationEvents_Event>()).Dispose);
+        ComEvents.ConnectionPointContainer.Remove(((IDisposable)kept.Provider<IDocumentEvents_Event>()).Dispose);
+        composer.Open(file);
+        kept.Close(false);
+        Assert.Equal(new[] { file }, opened);
+        Assert.Empty(closed);
+        Assert.Empty(composer.Sinks<IApplicationEvents>());
         File.Delete(file);
     }
 }
