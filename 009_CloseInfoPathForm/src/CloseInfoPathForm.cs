@@ -31,12 +31,20 @@ namespace CloseInfoPathForm
                 return;
             }
 
+            // Without the form to close, nothing is closed.
+            if (cmdArgs.Length == 0)
+            {
+                Console.Error.WriteLine("Usage: CloseInfoPathForm <form>");
+                Environment.ExitCode = 1;
+                return;
+            }
+
             windowCount = infopathApplication.Windows.Count;
 
             // if more than one form is opened, do not close the application, just the form
             if (1 == windowCount)
             {
-                // cmdArgs[0] is the form to close; with no argument this index throws. The close
+                // cmdArgs[0] is the form to close. The close
                 // goes through a separately obtained ExternalApplication object, late-bound by
                 // name.
                 Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateCall(Microsoft.VisualBasic.Interaction.GetObject("", "InfoPath.ExternalApplication"), null, "close", new object[] { cmdArgs[0] }, null, null, null, true);
