@@ -94,7 +94,7 @@ Public Class StartServer
     Public Sub Open()
         ComposerStart.Open("")
     End Sub
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
 
         Open()
     End Sub
