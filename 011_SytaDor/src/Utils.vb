@@ -131,7 +131,7 @@ Public Class Utils
         If Not n Is Nothing Then
             If Not n.ownerDocument Is Nothing Then
                 If Not n.baseName Is Nothing Then
-                    Return FindParentOfAttributeRecurs(n, n.ownerDocument.documentElement)
+                    Return FindParentOfAttributeRecurs(n, n.ownerDocument)
                 End If
             End If
         End If
@@ -251,6 +251,7 @@ Public Class Utils
         errorForm.Errors = InfopathDoc.Errors
         ' Modal; the caller waits until the error grid is closed.
         errorForm.ShowDialog()
+        errorForm.Dispose()
     End Sub
 
     Public Shared Sub CopyToClipboard(ByVal str As String)
