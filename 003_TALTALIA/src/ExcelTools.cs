@@ -68,6 +68,7 @@ namespace TALTALIA
 
             // Null references so Excel will close
             appExcelEngine = null;
+            cMyWorkbooks = null;
 
             // Collect unreferenced objects - eval release before program ends
             GC.Collect();
@@ -303,11 +304,14 @@ namespace TALTALIA
         {
             try
             {
-                // let's prompt for opening Excel file
-                string[] sWorkbookFullPath = ToolBox.OpenFileDialog("Excel file to import", "Excel files (*.xls;*.xlsx)|*.xls;*.xlsx", true);
+                // let's prompt for the Excel file to save to
+                SaveFileDialog sfdialog = new SaveFileDialog();
+                sfdialog.Title = "Excel file to save";
+                sfdialog.Filter = "Excel files (*.xls;*.xlsx)|*.xls;*.xlsx";
+                sfdialog.ShowDialog();
 
                 // save the first workbook
-                cMyWorkbooks[1].SaveAs(sWorkbookFullPath[0], XlFileFormat.xlXMLSpreadsheet, null, null, false, false, XlSaveAsAccessMode.xlExclusive, XlSaveConflictResolution.xlUserResolution, false, null, null, true);
+                cMyWorkbooks[1].SaveAs(sfdialog.FileName, XlFileFormat.xlOpenXMLWorkbook, null, null, false, false, XlSaveAsAccessMode.xlExclusive, XlSaveConflictResolution.xlUserResolution, false, null, null, true);
             }
             catch (Exception e)
             {

@@ -218,6 +218,8 @@ namespace TALTALIA {
             // This is only a starting value. The loop resets it to the object count, which grows
             // as children are queued.
             progressBar1.Maximum = FirstRecList.RecordCount;
+            // The worker shows its save dialog through this form: it needs the form's handle.
+            CreateHandle();
 
             ExportbackgroundWorker.RunWorkerAsync(SmarteamParameters);
 
@@ -284,7 +286,8 @@ namespace TALTALIA {
                 sfdialog.DefaultExt = "xls";
                 sfdialog.FileName = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "CSE Requirements.xls");
 
-                DialogResult fdlgResult = sfdialog.ShowDialog(this);
+                // The dialog is shown on the form's own (UI) thread, which the worker waits for.
+                DialogResult fdlgResult = (DialogResult)this.Invoke(new Func<DialogResult>(() => sfdialog.ShowDialog(this)));
                 // Declining the dialog throws. The catch shows the message and rethrows it, so
                 // RunWorkerCompleted reports an error, not a cancellation.
                 if (fdlgResult != DialogResult.OK) { throw new Exception("Operation cancelled."); }
@@ -583,12 +586,12 @@ namespace TALTALIA {
                     {
                         iExcelIndex++;
                         UpdateProgressbarTitleSafe("CSE is Working, please wait... Workbook " + iExcelIndex.ToString() + "/" + iFileCount.ToString());
-                        // Check if attributes are internal values 
-                        tSMT.INTERNAL_NAME = true;
                         sWorkSheetIndex = 1;
                         for (; sWorkSheetIndex <= fExcel.GetCountWorksheets(otheFilesPath[f]); sWorkSheetIndex++)
                         {
                             UpdateProgressbarTitleSafe("CSE is Working, please wait... Workbook " + iExcelIndex.ToString() + "/" + iFileCount.ToString() + " WS " + sWorkSheetIndex + "/" +  + fExcel.GetCountWorksheets(otheFilesPath[f]));
+                            // Check if attributes are internal values 
+                            tSMT.INTERNAL_NAME = true;
                             // This must match the header text that CreateExcelWorkSheet writes in
                             // row 1, column 2. Any other value makes the column headers be
                             // resolved as external names.
@@ -690,6 +693,8 @@ namespace TALTALIA {
                 else
                 {
                     ToolBox.DisplayErrorMessage("No project selected.");
+                    // Nothing was imported: the worker ends as cancelled, not as a success.
+                    e.Cancel = true;
                 }
 
                 fExcel.CloseExcel();

@@ -326,7 +326,7 @@ namespace TALTALIA
             {
                 //for a given record, retrieve the value at the given field index
                 short chldClassID = recordList.GetRecord(n).get_ValueAsSmallInt("S.CLASS_ID");
-                int chldObjId = recordList.GetRecord(n).get_ValueAsSmallInt("S.OBJECT_ID");
+                int chldObjId = recordList.GetRecord(n).get_ValueAsInteger("S.OBJECT_ID");
 
                 ISmObject smObj = _smSession.ObjectStore.RetrieveObject(chldClassID, chldObjId);
 

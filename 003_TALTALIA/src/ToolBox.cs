@@ -174,7 +174,7 @@ namespace TALTALIA
         /// joined by '/'. For example, an object with key C under parents B and then A gives
         /// "A/B/C". An object with two parents gives one path for each parent.
         /// </summary>
-        public static List<string> GetObjectHierarchicalPaths(ISmSession smSession, ISmObject smObject)
+        public static List<string> GetObjectHierarchicalPaths(ISmSession smSession, ISmObject smObject, List<string> walking = null)
         {
             char c = '/';
             // Only parents whose super class matches this object's super class are followed.
@@ -196,6 +196,15 @@ namespace TALTALIA
                 throw new Exception("Nul RIF ID for object " + reqID);
             }
 
+            // The keys of the objects whose paths are being walked: a walk that comes back to one
+            // closes a cycle, which adds no path and stops the recursion.
+            walking = walking ?? new List<string>();
+            if (walking.Contains(rifID))
+            {
+                return parentTreeList;
+            }
+            walking.Add(rifID);
+
             // Look for parents
             ISmObjects smParents = smObject.RetrieveParents(null);
 
@@ -209,11 +218,10 @@ namespace TALTALIA
                     ISmObject smDerObjParent = smParents[i].Clone();
                 if (smDerObjParent.SmClass.SuperClassId == superClassID)
                     {
-                        foreach (string Path in GetObjectHierarchicalPaths(smSession, smDerObjParent))
+                        foreach (string Path in GetObjectHierarchicalPaths(smSession, smDerObjParent, walking))
                         {
                             // If this key already appears in a parent path, the relation forms a
-                            // cycle. That path is dropped, which also stops endless recursion
-                            // through the cycle.
+                            // cycle. That path is dropped.
                             List<string> listHierarch = new List<string>(Path.Split(c));
 
                             // Si l'element pere est dans la liste des Ids, detection d'un bouclage, On n'ajoute pas l'element
@@ -231,6 +239,7 @@ namespace TALTALIA
                 parentTreeList.Add(rifID);
             }
 
+            walking.Remove(rifID);
            return parentTreeList;   
         }
 
@@ -516,7 +525,7 @@ namespace TALTALIA
                 return ToolBox.StringFormatEnum.StringFormat_HTML;
             }
 
-            moto = "^<[!]HTML.+</HTML>$";           
+            moto = "^<HTML.+</HTML>$";           
             if (Regex.IsMatch(InputString, moto))
             {
                 DisplayDebugMessage ("HTML");

@@ -4,21 +4,10 @@ using System.IO;
 using System.Linq;
 using ClosedXML.Excel;
 using Xunit;
-using Xunit.Abstractions;
-using Xunit.Sdk;
 using static TALTALIA.Tests.JobTests;
-
-// The export runs first: its file dialog, shown from a worker thread, hangs on Mono's X11 driver
-// once a file dialog has been shown from the test's thread in the same process.
-[assembly: TestCollectionOrderer("TALTALIA.Tests.ByName", "TALTALIA.Tests")]
 
 namespace TALTALIA.Tests
 {
-    public class ByName : ITestCollectionOrderer
-    {
-        public IEnumerable<ITestCollection> OrderTestCollections(IEnumerable<ITestCollection> collections) => collections.OrderBy(c => c.DisplayName, StringComparer.Ordinal);
-    }
-
     /// <summary>The export job, through TALTALIA.Application as the host calls it, on the sample vault.</summary>
     public class ExportTests
     {
@@ -32,7 +21,7 @@ namespace TALTALIA.Tests
                 var records = vault.Records(vault.Find("Requirements Module", "RM-001"));
                 messages = Dialogs.Run(() => new Application().ExportToExcel(vault.Session, records), Path.Combine(folder, "export.xls"));
             }
-            Assert.Contains("CSE Export succeeded !", messages);
+            Assert.Equal(new[] { "CSE Export succeeded !" }, messages);
             string dated = Directory.GetDirectories(folder).Single();
             Assert.Matches(@"^\d{4}-\d\d-\d\d_\d\d-\d\d-\d\d$", Path.GetFileName(dated));
             using (XLWorkbook book = Open(Path.Combine(dated, "export.xls")))
@@ -52,6 +41,12 @@ namespace TALTALIA.Tests
                 Assert.StartsWith(@"{\rtf1", rtf);
                 Assert.Contains(@"Stopping distance at 100 km/h: at most 40 m.\par On a dry road.", rtf);
             }
+
+            // The first workbook saved under a new name of the user's choice.
+            var excel = new ExcelTools();
+            excel.CreateWorkbook();
+            Dialogs.Run(excel.SaveExcelFile, Path.Combine(folder, "saved.xlsx"));
+            Assert.Equal("empty", Open(Path.Combine(folder, "saved.xlsx")).Worksheets.Single().Name);
         }
 
     }

@@ -158,7 +158,7 @@ namespace TALTALIA.Tests
         public void TheSessionDocumentNeedsItsIdsOnceAndItsLinksEnds()
         {
             var store = new DetachedObjectStore();
-            Req(store, "A");
+            Assert.Equal("A", Req(store, "A").ReqName);
             Assert.Contains("'ATTRIBUTE[@Name='TDM_ID']' could not be found",
                 Assert.Throws<Exception>(() => new DetachedReqObject(null, Node("<R Id='B' Name='X'><ATTRIBUTE Name='CSE_RIF_PRIMARY_KEY'>B</ATTRIBUTE></R>"))).Message);
             Assert.Contains("TDM_ID", Assert.Throws<ArgumentException>(() => new DetachedReqObject(null,
@@ -190,7 +190,46 @@ namespace TALTALIA.Tests
                 Assert.NotNull(stored.CheckDbExistence(vault.Session));
                 stored.ParentHLinks.RemoveAt(0);
                 Assert.Null(stored.CheckDbExistence(vault.Session));
+
+                // Under its parent, else anywhere by its key.
+                bool linked;
+                Assert.Equal("REQ-011", stored.CheckDbExistence(vault.Session, vault.Find("Primary Requirement", "REQ-010"), out linked).Data.get_ValueAsString("TDM_ID"));
+                Assert.True(linked);
+                Assert.Equal("REQ-011", stored.CheckDbExistence(vault.Session, vault.Find("Primary Requirement", "REQ-001"), out linked).Data.get_ValueAsString("TDM_ID"));
+                Assert.False(linked);
+
+                // R > A > B > A in the database.
+                string tag = Guid.NewGuid().ToString("N").Substring(0, 8);
+                var keys = new[] { tag + "R", tag + "A", tag + "B" };
+                var objects = new ISmObject[3];
+                for (int i = 0; i < 3; i++)
+                {
+                    objects[i] = vault.Session.ObjectStore.NewObject(311);
+                    objects[i].set_Value("CSE_RIF_PRIMARY_KEY", keys[i]);
+                    objects[i].InsertEx(null);
+                }
+                objects[1].LinkToParentEx(330, objects[0], null, null);
+                objects[2].LinkToParentEx(330, objects[1], null, null);
+                objects[1].LinkToParentEx(330, objects[2], null, null);
+                Assert.Equal(new[] { string.Join("/", keys) }, ToolBox.GetObjectHierarchicalPaths(vault.Session, objects[2]));
             }
+        }
+
+        [Fact]
+        public void TheMergeTreeDisposesTheChoiceBoxesItRebuilds()
+        {
+            var tree = new MergeTree();
+            tree.CreateControl();
+            TreeNode node = tree.MergeNodes.Add("parent");
+            node.Nodes.Add("child");
+            foreach (TreeNode each in new[] { node, node.Nodes[0] })
+                each.Tag = new MergeObject { MergeChoice = PossibleChoice.KeepUnchanged };
+            tree.RefreshTree();
+            var icons = (Control)Dialogs.Field(tree, "mergeTreeIconList");
+            Control[] boxes = icons.Controls.Cast<Control>().ToArray();
+            node.Expand();
+            Assert.Equal(2, icons.Controls.Count);
+            Assert.All(boxes, box => Assert.True(box.IsDisposed));
         }
     }
 }

@@ -126,6 +126,20 @@ namespace TALTALIA.Tests
                 Assert.Equal(new[] { "DRQ-104" }, leaves.Select(r => r.RequirementID));
                 Assert.Equal(5, leaves[0].Depth);
                 Assert.True(ExportDerivMatrix.DM_DepthOverflow);
+
+                // A derived requirement whose object id is beyond 16 bits.
+                string tag = "DRQ-" + Guid.NewGuid().ToString("N").Substring(0, 8);
+                ISmObject source = vault.Session.ObjectStore.NewObject(311);
+                source.InsertEx(null);
+                vault.Execute("INSERT INTO TN_REQUIREMENTS (OBJECT_ID, CLASS_ID, TDM_ID) SELECT MAX(OBJECT_ID) + 40000, 312, @p0 FROM TN_REQUIREMENTS", tag);
+                ISmObject big = vault.Find("Derived Requirement", tag);
+                source.LinkOneLevelEx(331, big, null, null);
+                var derivedFrom = new Requirement(vault.Session, source);
+                Exception error = Record.Exception(() => derivedFrom.RetrieveChildrenRequirements());
+                source.UnLinkEx(331, big, null);
+                vault.Execute("DELETE FROM TN_REQUIREMENTS WHERE TDM_ID = @p0 OR OBJECT_ID = @p1", tag, source.ObjectId);
+                Assert.Null(error);
+                Assert.Equal(tag, derivedFrom.ChildrenRequirements.Single().RequirementID);
             }
         }
     }

@@ -49,12 +49,21 @@ namespace TALTALIA.Tests
             return records;
         }
 
+        /// <summary>Runs SQL on the vault database (values as @p0, @p1, ...) for what the API cannot make.</summary>
+        public void Execute(string sql, params object[] values)
+        {
+            object db = typeof(ISmSession).GetField("Db", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(Session);
+            db.GetType().GetMethod("Execute", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(db, new object[] { sql, values });
+        }
+
         public void Dispose() => engine.Terminate();
     }
 
     /// <summary>Runs an add-in call as the host does (pumping until its forms have closed) while
     /// answering its dialogs as a user: file dialogs get the next of the given file names, message
-    /// boxes are read and closed, other forms go to the answer (on their thread) until it says done.</summary>
+    /// boxes are read and closed, other forms go to the answer (on their thread) until it says done.
+    /// A file dialog still open 10 s after its answer is closed (cancelled); one shown off the
+    /// caller's thread is noted among the messages.</summary>
     public static class Dialogs
     {
         public static List<string> Run(Action call, params string[] fileNames) => Run(call, null, fileNames);
@@ -64,6 +73,8 @@ namespace TALTALIA.Tests
             var messages = new List<string>();
             var files = new Queue<string>(fileNames);
             var handled = new HashSet<Form>();
+            var answered = new Dictionary<Form, DateTime>();
+            Thread caller = Thread.CurrentThread;
             bool done = false;
             var watcher = new Thread(() =>
             {
@@ -81,7 +92,12 @@ namespace TALTALIA.Tests
                     }
                     foreach (Form form in forms)
                     {
-                        if (form == null || handled.Contains(form) || !form.IsHandleCreated || !form.Visible)
+                        if (form == null || !form.IsHandleCreated || !form.Visible)
+                            continue;
+                        DateTime at;
+                        if (answered.TryGetValue(form, out at) && DateTime.Now - at > TimeSpan.FromSeconds(10) && answered.Remove(form))
+                            form.BeginInvoke((Action)form.Close);
+                        if (handled.Contains(form))
                             continue;
                         string type = form.GetType().Name;
                         if (type == "MessageBoxForm")
@@ -96,8 +112,12 @@ namespace TALTALIA.Tests
                             handled.Add(form);
                             object dialog = Field(form, "owner");
                             string file = files.Dequeue();
+                            answered[form] = DateTime.Now;
                             form.BeginInvoke((Action)(() =>
                             {
+                                if (Thread.CurrentThread != caller)
+                                    lock (messages)
+                                        messages.Add("A file dialog shown off the caller's thread");
                                 ((ComboBox)Field(dialog, "fileNameComboBox")).Text = file;
                                 ((Button)Field(dialog, "openSaveButton")).PerformClick();
                             }));
@@ -117,10 +137,13 @@ namespace TALTALIA.Tests
             {
                 int idleWorkers = AvailableWorkers();
                 call();
-                // The add-in's background worker runs to its end before this thread shows the forms
-                // it posted: Mono's X11 driver can deadlock when two threads map windows at once.
+                // While the add-in's background worker runs, this thread pumps as the host does: the
+                // export's worker shows its save dialog and updates its form through this thread.
                 for (int wait = 0; wait < 600 && AvailableWorkers() < idleWorkers; wait++)
+                {
+                    System.Windows.Forms.Application.DoEvents();
                     Thread.Sleep(100);
+                }
                 DateTime idleSince = DateTime.Now;
                 while (DateTime.Now - idleSince < TimeSpan.FromSeconds(2))
                 {

@@ -375,7 +375,7 @@ namespace TALTALIA.Controls
                             ToolBox.RefreshObjectAttributes(
                                 smSession,
                                 ref targetItem,
-                                "TDM_ID;TDM_DESCRIPTION");
+                                "TDM_ID;TDM_DESCRIPTION;CSE_RIF_PRIMARY_KEY");
                             string primaryKey =
                                 targetItem.Data.get_ValueAsString("CSE_RIF_PRIMARY_KEY");
                             ISmObject lastRevision =

@@ -45,8 +45,10 @@ namespace TALTALIA.Controls {
             // tops 0, 18, 36 and so on.
             int picBoxSizeLength = mergeTreeView.ItemHeight -2;
             int locationTop = 0;
-            //1) clear the existing icon list
-            mergeTreeIconList.Controls.Clear();
+            //1) clear the existing icon list (disposing a box removes it)
+            while (mergeTreeIconList.Controls.Count > 0) {
+                mergeTreeIconList.Controls[0].Dispose();
+            }
             //2) create the icons
             do {
                 PictureBox newPicBox = new PictureBox();

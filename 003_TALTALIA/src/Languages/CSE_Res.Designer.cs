@@ -40,79 +40,79 @@ namespace TALTALIA.Languages {
         
         internal static string LogWindow_Title {
             get {
-                return ResourceManager.GetString("LogWindow_Title", System.Globalization.CultureInfo.CurrentCulture);
+                return ResourceManager.GetString("LogWindow_Title", resourceCulture);
             }
         }
         
         internal static string LogWindow_btSaveAs {
             get {
-                return ResourceManager.GetString("LogWindow_btSaveAs", System.Globalization.CultureInfo.CurrentCulture);
+                return ResourceManager.GetString("LogWindow_btSaveAs", resourceCulture);
             }
         }
         
         internal static string LogWindow_btClose {
             get {
-                return ResourceManager.GetString("LogWindow_btClose", System.Globalization.CultureInfo.CurrentCulture);
+                return ResourceManager.GetString("LogWindow_btClose", resourceCulture);
             }
         }
         
         internal static string ExceptionWindow_btnDetails {
             get {
-                return ResourceManager.GetString("ExceptionWindow_btnDetails", System.Globalization.CultureInfo.CurrentCulture);
+                return ResourceManager.GetString("ExceptionWindow_btnDetails", resourceCulture);
             }
         }
         
         internal static string ExceptionWindow_OK {
             get {
-                return ResourceManager.GetString("ExceptionWindow_OK", System.Globalization.CultureInfo.CurrentCulture);
+                return ResourceManager.GetString("ExceptionWindow_OK", resourceCulture);
             }
         }
         
         internal static string ExceptionWindow_Title {
             get {
-                return ResourceManager.GetString("ExceptionWindow_Title", System.Globalization.CultureInfo.CurrentCulture);
+                return ResourceManager.GetString("ExceptionWindow_Title", resourceCulture);
             }
         }
         
         internal static string MergeForm_ApplyChanges {
             get {
-                return ResourceManager.GetString("MergeForm_ApplyChanges", System.Globalization.CultureInfo.CurrentCulture);
+                return ResourceManager.GetString("MergeForm_ApplyChanges", resourceCulture);
             }
         }
         
         internal static string MergeForm_btCancel {
             get {
-                return ResourceManager.GetString("MergeForm_btCancel", System.Globalization.CultureInfo.CurrentCulture);
+                return ResourceManager.GetString("MergeForm_btCancel", resourceCulture);
             }
         }
         
         internal static string MergeForm_Title {
             get {
-                return ResourceManager.GetString("MergeForm_Title", System.Globalization.CultureInfo.CurrentCulture);
+                return ResourceManager.GetString("MergeForm_Title", resourceCulture);
             }
         }
         
         internal static string ProgressBarForm_CancelButton {
             get {
-                return ResourceManager.GetString("ProgressBarForm_CancelButton", System.Globalization.CultureInfo.CurrentCulture);
+                return ResourceManager.GetString("ProgressBarForm_CancelButton", resourceCulture);
             }
         }
         
         internal static string ProgressBarForm_label1 {
             get {
-                return ResourceManager.GetString("ProgressBarForm_label1", System.Globalization.CultureInfo.CurrentCulture);
+                return ResourceManager.GetString("ProgressBarForm_label1", resourceCulture);
             }
         }
         
         internal static string ProgressBarForm_Title {
             get {
-                return ResourceManager.GetString("ProgressBarForm_Title", System.Globalization.CultureInfo.CurrentCulture);
+                return ResourceManager.GetString("ProgressBarForm_Title", resourceCulture);
             }
         }
         
         internal static string Title {
             get {
-                return ResourceManager.GetString("Title", System.Globalization.CultureInfo.CurrentUICulture);
+                return ResourceManager.GetString("Title", resourceCulture);
             }
         }
     }

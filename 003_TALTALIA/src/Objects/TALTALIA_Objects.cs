@@ -108,10 +108,10 @@ namespace TALTALIA.Objects
             GetBaseAttributes(smSession, xmlNode);
 
             //Req ID
-            ReqName = p_ReqID;
-            // The ID is read from the XML attribute; a TDM_DESCRIPTION in the base attributes then
-            // replaces ReqName.
+            // The ID is read from the XML attribute and is the name; a TDM_DESCRIPTION in the base
+            // attributes then replaces ReqName.
             p_ReqID = GetXMLValue(xmlNode, "ATTRIBUTE[@Name='TDM_ID']");
+            ReqName = p_ReqID;
 
             //CSE RIF Primary Key
             p_CseRifPrimaryKey = GetXMLValue(xmlNode, "ATTRIBUTE[@Name='CSE_RIF_PRIMARY_KEY']");
@@ -329,8 +329,11 @@ namespace TALTALIA.Objects
                 return smObject;
             }
 
-            // Second pass adds a plain search of the Requirements class by primary key anywhere in
-            // the database; LinkedAsChild stays false.
+            // Second pass runs a new, plain search of the Requirements class by primary key
+            // anywhere in the database; LinkedAsChild stays false.
+            smQuery = smSession.ObjectStore.NewQuery();
+            queryDefinition = smQuery.QueryDefinition;
+            queryDefinition.CaseSensitive = true;
             queryDefinition.Roles.Add((short)ToolBox.ClassIDFromClassName(smSession, "Requirements"), "F");
             queryDefinition.Select.Add("STATE", "F", true);
             queryDefinition.Select.Add("CLASS_ID", "F", true);
@@ -395,10 +398,10 @@ namespace TALTALIA.Objects
             {
                 foreach (string detReqObjectHierPath in detachedReqHierPaths)
                 {
-                    // This is a plain string suffix test, so a document path "B/C" matches a
-                    // database path "A/B/C"; a document path with more levels than the database
-                    // path cannot match.
-                    if (dbObjHierPath.EndsWith(detReqObjectHierPath))
+                    // A suffix test on whole keys, so a document path "B/C" matches a database
+                    // path "A/B/C" but not "A/XB/C"; a document path with more levels than the
+                    // database path cannot match.
+                    if (dbObjHierPath == detReqObjectHierPath || dbObjHierPath.EndsWith("/" + detReqObjectHierPath))
                     {
                         hierPathMatch = true;
                         break;
