@@ -4,11 +4,10 @@ cd "$(dirname "$0")"
 NAME=$1; shift
 export MONO_IOMAP=all
 export MONO_EVENTLOG_TYPE=${MONO_EVENTLOG_TYPE:-local:$PWD/eventlog}
-WEB=$(ls -d [0-9]*_"$NAME"/src 2>/dev/null | head -1)
-if [ -f "$WEB/Web.config" ]; then
+if [ -f "$NAME/Web.config" ]; then
   # An ASP.NET part: its web folder served on 127.0.0.1 (port: first argument, else 8080).
-  exec mono stubs/AspNetHost/bin/Debug/net48/AspNetHost.exe "$WEB" "${1:-8080}"
+  exec mono stubs/AspNetHost/bin/Debug/net48/AspNetHost.exe "$NAME" "${1:-8080}"
 fi
-EXE=$(ls */src/bin/Debug/net48/"$NAME".exe */example/bin/Debug/net48/"$NAME".exe 2>/dev/null | head -1)
+EXE=$(ls "$NAME"/bin/Debug/net48/"$NAME".exe */src/bin/Debug/net48/"$NAME".exe */example/bin/Debug/net48/"$NAME".exe 2>/dev/null | head -1)
 [ -n "$EXE" ] || { echo "$NAME is not built: run ./build.sh" >&2; exit 1; }
 exec mono "$EXE" "$@"

@@ -20,7 +20,7 @@ namespace APQP.Tests
 
         public WebSite()
         {
-            string web = Path.GetFullPath(Path.Combine(Here, "..", "..", "..", "..", "..", "001_APQP", "src"));
+            string web = Path.GetFullPath(Path.Combine(Here, "..", "..", "..", "..", "..", "APQP"));
             Directory.CreateDirectory(Path.Combine(root, "bin"));
             foreach (var file in Directory.GetFiles(web, "*.aspx").Append(Path.Combine(web, "Web.config")).Append(Path.Combine(Here, "SetSession.aspx")))
                 File.Copy(file, Path.Combine(root, Path.GetFileName(file)));
