@@ -1,4 +1,4 @@
-// Stand-in for the mail component (ProgId "vbSendMail.clsSendMail") whose interop is 004_vbSendMail:
+// Stand-in for the mail component (ProgId "vbSendMail.clsSendMail") whose interop is vbSendMail:
 // the component cannot be had here. Send mails the message for real over SMTP (System.Net.Mail) to
 // SMTPHost:SMTPPort and raises SendSuccesful or SendFailed (with the reason) through its connection
 // points, so that 004's event provider and sink helper deliver them.
