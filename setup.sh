@@ -15,5 +15,5 @@ if ! mariadb-admin ping >/dev/null 2>&1; then
 fi
 for i in $(seq 30); do mariadb-admin ping >/dev/null 2>&1 && break; sleep 1; done
 # The NLS namespace of the Help About texts is the one that 007's Translator names.
-NLS_CONTROLS=$(sed -n 's/.*NM_NAMESPACE_CONTROLS As String = "\(.*\)"/\1/p' 007_HelpAbout/src/Translator.vb)
+NLS_CONTROLS=$(sed -n 's/.*NM_NAMESPACE_CONTROLS As String = "\(.*\)"/\1/p' HelpAbout/Translator.vb)
 for f in stubs/SmarTeam/*.sql; do (echo "SET @nls_controls = '$NLS_CONTROLS';"; cat "$f") | mariadb; done
