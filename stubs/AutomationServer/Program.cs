@@ -1,4 +1,4 @@
-// Stand-in for AutomationServer, the program that 008_JobServerWatcher watches and starts: it keeps
+// Stand-in for AutomationServer, the program that JobServerWatcher watches and starts: it keeps
 // running and writes its life sign (WATCHING / LIFESIGN, the time now) into AutomationServer.ini
 // beside it from time to time. Built as a native AutomationServer.exe (see AutomationServer.csproj).
 using System;
