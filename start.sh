@@ -8,6 +8,6 @@ if [ -f "$NAME/Web.config" ]; then
   # An ASP.NET part: its web folder served on 127.0.0.1 (port: first argument, else 8080).
   exec mono stubs/AspNetHost/bin/Debug/net48/AspNetHost.exe "$NAME" "${1:-8080}"
 fi
-EXE=$(ls "$NAME"/bin/Debug/net48/"$NAME".exe */src/bin/Debug/net48/"$NAME".exe */example/bin/Debug/net48/"$NAME".exe 2>/dev/null | head -1)
-[ -n "$EXE" ] || { echo "$NAME is not built: run ./build.sh" >&2; exit 1; }
+EXE="$NAME/bin/Debug/net48/$NAME.exe"
+[ -f "$EXE" ] || { echo "$NAME is not built: run ./build.sh" >&2; exit 1; }
 exec mono "$EXE" "$@"
