@@ -96,14 +96,14 @@ Public Class FormsEvents
             'LOCK Objects first
             '-------------------------------------------------------------
             If LockObjects Then ' Lock object only if requested
-                Dim XObj As Object = Nothing
+                Dim CSEXML As Object = Nothing
                 Try
-                    XObj = CreateObject(CSE_XML_App)
+                    CSEXML = CreateObject(CSE_XML_App)
                 Catch sysexc As Exception
                     e.XDocument.UI.Alert("Could not  open CSE_XML library" & vbCrLf + sysexc.Message + vbCrLf + sysexc.StackTrace.ToString)
                 End Try
-                If Not (XObj Is Nothing) Then
-                    XObj.LockObjects(e.XDocument.URI)
+                If Not (CSEXML Is Nothing) Then
+                    CSEXML.LockObjects(e.XDocument.URI)
                 End If
             End If
 
@@ -132,10 +132,10 @@ Public Class FormsEvents
             ' Call module specific function to initialize CHAPTERID attributes
             '-------------------------------------------------------------
             If InitChapterId Then
-                Dim xDoc As IXMLDOMNode = e.XDocument.DOM.documentElement
-                If xDoc IsNot Nothing Then
-                    If xDoc.attributes IsNot Nothing Then
-                        Dim ChapterIdNode As DOMNode = xDoc.attributes.getNamedItem(ChapterIdAttr)
+                Dim RootElement As IXMLDOMNode = e.XDocument.DOM.documentElement
+                If RootElement IsNot Nothing Then
+                    If RootElement.attributes IsNot Nothing Then
+                        Dim ChapterIdNode As DOMNode = RootElement.attributes.getNamedItem(ChapterIdAttr)
                         If ChapterIdNode IsNot Nothing Then
                             ' The root CHAPTERID is set only when it is empty. An existing value
                             ' is kept. Renumbering runs only when the root has a CHAPTERID
@@ -143,7 +143,7 @@ Public Class FormsEvents
                             If ChapterIdNode.text = "" Then
                                 ChapterIdNode.text = "1"
                             End If
-                            Utils.InitChapterIds(xDoc)
+                            Utils.InitChapterIds(RootElement)
                         End If
                     End If
                 End If
@@ -199,7 +199,7 @@ Public Class FormsEvents
         Try
             NeedSyncNode = e.Site.attributes.getNamedItem(NeedSyncAttr)
             If NeedSyncNode Is Nothing Then
-                Err.Raise(&H80040202, "OnAfterChange_Single " & Erl, "No NEED_SYNC_ATTR")
+                Err.Raise(vbObjectError + errIsNothing, "OnAfterChange_Single " & Erl, "No NEED_SYNC_ATTR")
             End If
             NeedSyncNode.text = AttrNeedSync
         Catch sysexc As Exception
@@ -231,8 +231,7 @@ Public Class FormsEvents
                (e.Operation = opDeleteCt Or e.Operation = opInsertCt) Then
                 ' Numbering is rebuilt from the container of the inserted or deleted row, so
                 ' sibling rows get consistent ids.
-                Dim ChapterId As IXMLDOMNode = e.Parent
-                Call Utils.InitChapterIds(ChapterId)
+                Call Utils.InitChapterIds(e.Parent)
             End If
         End If
     End Sub  ' OnAfterChange_UpdateChapterId()
@@ -326,7 +325,7 @@ Public Class FormsEvents
                                 '----------------------------------------------------------------------
                                 NeedSyncNode = NodeToCheck.attributes.getNamedItem(NeedSyncAttr)
                                 If NeedSyncNode Is Nothing Then
-                                    Err.Raise(&H80040202, "RequTreeForm_OnAfterChange " & Erl, "No NEED_SYNC_ATTR")
+                                    Err.Raise(vbObjectError + errIsNothing, "RequTreeForm_OnAfterChange " & Erl, "No NEED_SYNC_ATTR")
                                 End If
                                 ' Every branch ends with BOTH. Only ATTRIBUTES or any other value
                                 ' is actually rewritten.
@@ -373,7 +372,7 @@ Public Class FormsEvents
                         ' the changed node.
                         NeedSyncNode = e.Site.attributes.getNamedItem(NeedSyncAttr)
                         If NeedSyncNode Is Nothing Then
-                            Err.Raise(&H80040202, "0nNode_OnAfterChange " & Erl, "No NEED_SYNC_ATTR")
+                            Err.Raise(vbObjectError + errIsNothing, "0nNode_OnAfterChange " & Erl, "No NEED_SYNC_ATTR")
                         End If
                         Dim MemNeedSync As String = NeedSyncNode.text
                         ' BOTH and ATTRIBUTES are both left as they are. Only another value, such
@@ -387,7 +386,7 @@ Public Class FormsEvents
                     Case Else
                         ' Any other node type raises the errUnexpectedCase code, and the Catch
                         ' below turns it into an alert.
-                        Err.Raise(&H80040201, "RequTreeForm_OnAfterChange " & Erl, "Unexpected e.Source.nodeType")
+                        Err.Raise(vbObjectError + errUnexpectedCase, "RequTreeForm_OnAfterChange " & Erl, "Unexpected e.Source.nodeType")
                 End Select
             Catch sysexc As Exception
                 e.XDocument.UI.Alert(sysexc.Message + sysexc.StackTrace.ToString)
