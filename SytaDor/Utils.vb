@@ -94,12 +94,12 @@ Public Class Utils
     Private Shared Function FindParentOfAttributeRecurs(ByVal n As IXMLDOMNode, ByVal parent As IXMLDOMNode) As IXMLDOMNode
         Dim child As IXMLDOMNode
         Dim att As IXMLDOMNode
-        Dim tmp As IXMLDOMNode
+        Dim owner As IXMLDOMNode
         Dim AttName As String
 
         child = parent.firstChild
         att = Nothing
-        tmp = Nothing
+        owner = Nothing
         AttName = n.baseName
 
         While Not child Is Nothing
@@ -111,11 +111,11 @@ Public Class Utils
                     End If
                 End If
             End If
-            If child.nodeType = 1 Then
+            If child.nodeType = DOMNodeType.NODE_ELEMENT Then
                 If child.hasChildNodes Then
-                    tmp = FindParentOfAttributeRecurs(n, child)
-                    If Not tmp Is Nothing Then
-                        Return tmp
+                    owner = FindParentOfAttributeRecurs(n, child)
+                    If Not owner Is Nothing Then
+                        Return owner
                     End If
                 End If
             End If
@@ -262,14 +262,14 @@ Public Class Utils
     ''' True when no direct child has prefix "ns1". A node with no children counts as a leaf.
     ''' </summary>
     Public Shared Function IsCSELeafNode(ByVal n As IXMLDOMNode) As Boolean
-        Dim d As Object
-        d = True
+        Dim IsLeaf As Boolean
+        IsLeaf = True
         For Cnt As Long = 0 To n.childNodes.length - 1
             If n.childNodes.item(Cnt).prefix = "ns1" Then
-                d = False
+                IsLeaf = False
             End If
         Next
-        Return d
+        Return IsLeaf
     End Function
     ''' <summary>
     ''' Renumbers n's direct "ns1" children that carry CHAPTERID as parent id plus position, e.g.
