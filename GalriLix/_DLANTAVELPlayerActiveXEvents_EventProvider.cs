@@ -5,7 +5,6 @@ namespace GalriLix
     using System.Runtime.InteropServices;
     using System.Runtime.InteropServices.ComTypes;
     using System.Threading;
-    using GalriLix;
 
     internal sealed partial class _DLANTAVELPlayerActiveXEvents_EventProvider : _DLANTAVELPlayerActiveXEvents_Event, IDisposable
     {
@@ -57,14 +56,14 @@ namespace GalriLix
                 }
                 // Each handler gets a new helper, so adding the same handler twice makes two
                 // connections and two callbacks per event.
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
                 // Advise runs before the helper is stored, so if it throws nothing is added to the
                 // list. The cookie it returns is kept on the helper for the later Unadvise.
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
                 // This is the only delegate field set on this helper. The remove methods find the
                 // helper again through this field alone.
-                item.m_AddActorsDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                helper.m_AddActorsDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -85,10 +84,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_BeginLoadModelDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_BeginLoadModelDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -109,10 +108,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_ChangeConfigurationDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_ChangeConfigurationDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -133,10 +132,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_ChangeLayerDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_ChangeLayerDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -157,10 +156,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_ChangeMarkerDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_ChangeMarkerDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -181,10 +180,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_ChangePosDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_ChangePosDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -204,10 +203,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_ChangePropertiesDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_ChangePropertiesDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -228,10 +227,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_ChangeSelectionDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_ChangeSelectionDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -251,10 +250,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_ChangeViewsDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_ChangeViewsDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -275,10 +274,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_ChangeVisibilityDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_ChangeVisibilityDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -298,10 +297,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_ClickDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_ClickDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -321,10 +320,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_DblClickDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_DblClickDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -345,10 +344,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_DisplayLessThan32BitsDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_DisplayLessThan32BitsDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -368,10 +367,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_EndLoadModelDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_EndLoadModelDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -392,10 +391,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_ErrorDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_ErrorDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -415,10 +414,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_GetHighlightDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_GetHighlightDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -438,10 +437,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_LooseHighlightDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_LooseHighlightDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -461,10 +460,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_LinkDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_LinkDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -484,10 +483,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_PlayBeginDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_PlayBeginDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -507,10 +506,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_PlayChangeMarkerDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_PlayChangeMarkerDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -530,10 +529,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_PlayChangePosDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_PlayChangePosDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -554,10 +553,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_PlayEndDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_PlayEndDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -577,10 +576,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_ReadyStateChangeDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_ReadyStateChangeDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -601,10 +600,10 @@ namespace GalriLix
                 {
                     this.Init();
                 }
-                _DLANTAVELPlayerActiveXEvents_SinkHelper item = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
-                this.m_ConnectionPoint.Advise(item, out item.m_dwCookie);
-                item.m_RemoveActorsDelegate = handler;
-                this.m_aEventSinkHelpers.Add(item);
+                _DLANTAVELPlayerActiveXEvents_SinkHelper helper = new _DLANTAVELPlayerActiveXEvents_SinkHelper();
+                this.m_ConnectionPoint.Advise(helper, out helper.m_dwCookie);
+                helper.m_RemoveActorsDelegate = handler;
+                this.m_aEventSinkHelpers.Add(helper);
             }
             finally
             {
@@ -629,7 +628,7 @@ namespace GalriLix
             // result into an exception. Neither field is assigned in that case, and the calling
             // add throws before it reaches Advise.
             this.m_ConnectionPointContainer.FindConnectionPoint(ref riid, out ppCP);
-            this.m_ConnectionPoint = (IConnectionPoint) ppCP;
+            this.m_ConnectionPoint = ppCP;
             // A list only exists while a connection point does. The previous list was set to null
             // together with the connection point when the last handler was removed.
             this.m_aEventSinkHelpers = new ArrayList();
