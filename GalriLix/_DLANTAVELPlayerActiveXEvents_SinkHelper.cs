@@ -119,18 +119,18 @@ namespace GalriLix
         }
         
         /// <summary>
-        /// This is the only event with ref parameters. A handler may replace strMes or set
-        /// pbCancelDisplay, and the new values reach the control once this method returns.
+        /// This is the only event with ref parameters. A handler may replace Description or set
+        /// CancelDisplay, and the new values reach the control once this method returns.
         /// </summary>
-        public void Error(short iNum, ref string strMes, int dwData, string libelle, string srcFile, int srcLine, ref bool pbCancelDisplay)
+        public void Error(short Number, ref string Description, int Scode, string Source, string HelpFile, int HelpContext, ref bool CancelDisplay)
         {
-            // With no handler, strMes and pbCancelDisplay go back exactly as the control passed
+            // With no handler, Description and CancelDisplay go back exactly as the control passed
             // them. The control's own default for the display decision then stands.
             if ((this.m_ErrorDelegate != null))
             {
                 // The ref arguments pass straight through to the handler with no copy. Whatever
                 // the last handler in the chain writes is what the control sees.
-                this.m_ErrorDelegate(iNum, ref strMes, dwData, libelle, srcFile, srcLine, ref pbCancelDisplay);
+                this.m_ErrorDelegate(Number, ref Description, Scode, Source, HelpFile, HelpContext, ref CancelDisplay);
             }
         }
         
@@ -166,11 +166,11 @@ namespace GalriLix
             }
         }
         
-        public void ChangeProperties(string strCams)
+        public void ChangeProperties(string strPropertyMap)
         {
             if ((this.m_ChangePropertiesDelegate != null))
             {
-                this.m_ChangePropertiesDelegate(strCams);
+                this.m_ChangePropertiesDelegate(strPropertyMap);
             }
         }
         
