@@ -25,13 +25,11 @@ namespace SelsaNix
         private void Init()
         {
             IConnectionPoint point;
-            Guid iid;
-            byte[] buffer = new byte[] { 170, 0x8f, 0x26, 0x21, 0x76, 0xfc, 0xca, 0x44, 0x84, 0xab, 0x21, 120, 7, 0x80, 0x84, 0x91 };
-            iid = new Guid(buffer);
+            Guid iid = new Guid(new byte[] { 170, 0x8f, 0x26, 0x21, 0x76, 0xfc, 0xca, 0x44, 0x84, 0xab, 0x21, 120, 7, 0x80, 0x84, 0x91 });
             // If the container has no connection point for this IID, the COM call fails and the
             // add that triggered Init fails with it.
             this.m_ConnectionPointContainer.FindConnectionPoint(ref iid, out point);
-            this.m_ConnectionPoint = (IConnectionPoint)point;
+            this.m_ConnectionPoint = point;
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
 
@@ -54,10 +52,10 @@ namespace SelsaNix
                     }
                     // Advise hands back the cookie that identifies this sink. Unadvise needs it
                     // later, so it is stored on the helper.
-                    this.m_ConnectionPoint.Advise((object)helper, out cookie);
+                    this.m_ConnectionPoint.Advise(helper, out cookie);
                     helper.m_dwCookie = cookie;
                     helper.m_CommandDelegate = value;
-                    this.m_aEventSinkHelpers.Add((object)helper);
+                    this.m_aEventSinkHelpers.Add(helper);
                 }
                 finally
                 {
@@ -135,10 +133,10 @@ namespace SelsaNix
                     {
                         this.Init();
                     }
-                    this.m_ConnectionPoint.Advise((object)helper, out cookie);
+                    this.m_ConnectionPoint.Advise(helper, out cookie);
                     helper.m_dwCookie = cookie;
                     helper.m_UpdateCommandUIDelegate = value;
-                    this.m_aEventSinkHelpers.Add((object)helper);
+                    this.m_aEventSinkHelpers.Add(helper);
                 }
                 finally
                 {
@@ -200,10 +198,10 @@ namespace SelsaNix
                     {
                         this.Init();
                     }
-                    this.m_ConnectionPoint.Advise((object)helper, out cookie);
+                    this.m_ConnectionPoint.Advise(helper, out cookie);
                     helper.m_dwCookie = cookie;
                     helper.m_OpenDocumentDelegate = value;
-                    this.m_aEventSinkHelpers.Add((object)helper);
+                    this.m_aEventSinkHelpers.Add(helper);
                 }
                 finally
                 {
@@ -265,10 +263,10 @@ namespace SelsaNix
                     {
                         this.Init();
                     }
-                    this.m_ConnectionPoint.Advise((object)helper, out cookie);
+                    this.m_ConnectionPoint.Advise(helper, out cookie);
                     helper.m_dwCookie = cookie;
                     helper.m_ActivateDocumentDelegate = value;
-                    this.m_aEventSinkHelpers.Add((object)helper);
+                    this.m_aEventSinkHelpers.Add(helper);
                 }
                 finally
                 {
@@ -329,10 +327,10 @@ namespace SelsaNix
                     {
                         this.Init();
                     }
-                    this.m_ConnectionPoint.Advise((object)helper, out cookie);
+                    this.m_ConnectionPoint.Advise(helper, out cookie);
                     helper.m_dwCookie = cookie;
                     helper.m_CloseApplicationDelegate = value;
-                    this.m_aEventSinkHelpers.Add((object)helper);
+                    this.m_aEventSinkHelpers.Add(helper);
                 }
                 finally
                 {

@@ -29,12 +29,12 @@ namespace SelsaNix {
         /// FindConnectionPoint throws, both fields stay as they were, so the next add tries again.
         /// </summary>
         private void Init() {
-            System.Runtime.InteropServices.ComTypes.IConnectionPoint pCP = null;
+            System.Runtime.InteropServices.ComTypes.IConnectionPoint point = null;
             // This is the interface ID requested from the container. Every sink advised on the
             // returned point receives calls for that interface.
-            System.Guid tmpGuid = new System.Guid(0xde79bc3c, 0x1ce6, 0x4db7, 0x81, 0x6a, 0x63, 7, 0xd8, 0xad, 0xf4, 0x18);
-            ((System.Runtime.InteropServices.ComTypes.IConnectionPointContainer)(m_ConnectionPointContainer)).FindConnectionPoint(ref tmpGuid, out pCP);
-            m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(pCP));
+            System.Guid iid = new System.Guid(0xde79bc3c, 0x1ce6, 0x4db7, 0x81, 0x6a, 0x63, 7, 0xd8, 0xad, 0xf4, 0x18);
+            m_ConnectionPointContainer.FindConnectionPoint(ref iid, out point);
+            m_ConnectionPoint = point;
             // The list is recreated only here, together with the connection point, which keeps the
             // two fields paired.
             m_aEventSinkHelpers = new System.Collections.ArrayList();
@@ -1339,8 +1339,7 @@ namespace SelsaNix {
         /// The constructor does not connect to anything. The cast requires the object to expose
         /// IConnectionPointContainer, and an object that does not will make the cast throw.
         /// </summary>
-        public IDocumentEvents_EventProvider(object container) : 
-                base() {
+        public IDocumentEvents_EventProvider(object container) {
             this.m_ConnectionPointContainer = ((System.Runtime.InteropServices.ComTypes.IConnectionPointContainer)(container));
         }
         /// <summary>
@@ -1362,7 +1361,7 @@ namespace SelsaNix {
             finally {
                 Monitor.Exit(this);
             }
-            GC.SuppressFinalize(((Object)(this)));
+            GC.SuppressFinalize(this);
         }
     }
 }
