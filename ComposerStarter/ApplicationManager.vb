@@ -56,7 +56,7 @@ Partial Public Class ApplicationManager
             System.GC.WaitForPendingFinalizers()
             System.GC.Collect()
             'tell com to release the reference before we unreference the object
-            Dim retval As Integer = If(IsComObject(a), ReleaseComObject(a), 0)
+            If IsComObject(a) Then ReleaseComObject(a)
             a = Nothing
             CloseComposerStarter()
         End If
@@ -191,17 +191,17 @@ Partial Public Class ApplicationManager
         End If
     End Function
     ''' <summary>
-    ''' Builds "label@parent", e.g. "Check In@Lifecycle@SmarTeam". Def is the userData that
-    ''' CommandEvent later receives.
+    ''' Builds "label@parent", e.g. "Check In@Lifecycle@SmarTeam". userData is what CommandEvent
+    ''' later receives.
     ''' </summary>
-    Public Sub AddMenu(ByVal parent As String, ByVal Id As String, ByVal defaultStr As String, ByVal Def As String)
+    Public Sub AddMenu(ByVal parent As String, ByVal messageId As String, ByVal defaultStr As String, ByVal userData As String)
         Dim Menuloc As Short = 3   ' Composer Menus
         Dim Menupos As Short = 2
         Dim menuDef As String
 
-        menuDef = SmartDoc.GetNLSString(Id, defaultStr) + "@" + parent
+        menuDef = SmartDoc.GetNLSString(messageId, defaultStr) + "@" + parent
 
-        ComposerApp.AddMenuItem(Menuloc, menuDef, Def)
+        ComposerApp.AddMenuItem(Menuloc, menuDef, userData)
 
     End Sub
     Public Sub Connect()

@@ -6,7 +6,7 @@ Public Class StartServer
     Private ComposerStart As New ApplicationManager
     Private FileParam As String
     Public DoCommand As String
-    Private Sub runForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub StartServer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         'Load starts here
         If My.Application.CommandLineArgs.Count > 0 Then
             FileParam = My.Application.CommandLineArgs(0)
