@@ -34,10 +34,11 @@ Module modMain
         Dim oSmarTeam As SmApplic.SmEngine
         Dim oSmSession As SmApplic.ISmSession
         Dim oSmDatabase As SmApplic.SmDatabase
-        Dim sErrN1, sErrN2 As String
-        Dim sErrN8 As String
-        Dim s2, s3, s8, s9, s10, s11, s12, s13, s14, s15, s16, s17, s18, s19, s20 As String
-        Dim s22 As String
+        Dim sErrClass, sErrTask As String
+        Dim sErrSend As String
+        Dim sNoUser, sUpdateRequest, sTodayIntro, sProjectNoLabel, sProjectNameLabel, sOwnerLabel, sCheckRequest As String
+        Dim sProgressLabel, sDelayedIntro, sTaskInfoHeading, sTaskNameLabel, sTodaySubject, sTaskNameColumn, sTargetFinishLabel, sDelayedSubject As String
+        Dim sPrjNameColumn As String
         Dim oTaskClass, oTask, oUserClass, oPrjClass, oLeafClass, oLinkClass As SmApplic.ISmClass
         Dim oSimpleQuery As SmApplic.ISmSimpleQuery
         Dim lPreno As Long
@@ -119,39 +120,39 @@ Module modMain
             'NLS
             '*************************
             sNlsFile = "smarteam.std.NLS.Controls.PMS"
-            sErrN1 = _
+            sErrClass = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILCLASSERR", "Error was happened when getting class information : ")
-            sErrN2 = _
+            sErrTask = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILTASKERR", "Error was happened when retrieving task information : ")
-            sErrN8 = _
+            sErrSend = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILSENDERR", "Error was happened when sending mail : ")
-            s9 = _
+            sProjectNoLabel = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILPROJECTNO", "Project No   : ")
-            s10 = _
+            sProjectNameLabel = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILPROJECTNAME", "Project Name : ")
-            s16 = _
+            sTaskNameLabel = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILTASKNAME", "Task Name    : ")
-            s19 = _
+            sTargetFinishLabel = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILTFD", "Target Finish Date : ")
-            s15 = _
+            sTaskInfoHeading = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILTASKINFO", "<Task Info>")
-            s17 = _
+            sTodaySubject = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILTASKTITLE", "Tasks what should be started today")
-            s2 = _
+            sNoUser = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILNOUSER", "No assigned user")
-            s11 = _
+            sOwnerLabel = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILOWNER", "Owner          : ")
-            s13 = _
+            sProgressLabel = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILPRATIO", "Progress Ratio : ")
-            s20 = _
+            sDelayedSubject = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILTASKTITLE2", "Delayed Tasks")
-            s8 = _
+            sTodayIntro = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILTASKBODY1", "Following tasks were planned to be started today.")
-            s14 = _
+            sDelayedIntro = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILTASKBODY2", "Following tasks are being delayed.")
-            s3 = _
+            sUpdateRequest = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILTASKBODY3", "Update after finishing.")
-            s12 = _
+            sCheckRequest = _
                 NlsUtility.GetTranslatedMessage(sNlsFile, "MAILTASKBODY4", "Please check owner and task.")
             '
             '*************************
@@ -174,11 +175,11 @@ Module modMain
             '*************************
             'Field Name
             '*************************
-            s22 = CommonModule2.GetRealName(oSmSession, "PRJ_NAME")
-            ' s22 and s18 hold the real column names for the project name and task name. The
-            ' queries select them under these names and the mail bodies read them back the same
-            ' way.
-            s18 = CommonModule2.GetRealName(oSmSession, "PMS_NAME")
+            sPrjNameColumn = CommonModule2.GetRealName(oSmSession, "PRJ_NAME")
+            ' sPrjNameColumn and sTaskNameColumn hold the real column names for the project name and
+            ' task name. The queries select them under these names and the mail bodies read them
+            ' back the same way.
+            sTaskNameColumn = CommonModule2.GetRealName(oSmSession, "PMS_NAME")
             '
             '*************************
             'LookUpList
@@ -192,9 +193,9 @@ Module modMain
             sServer = CommonModule2.ReadConfig(oSmSession, "SmarTeamServer")
 
         Catch ex As Exception
-            ' If the failure happens before the messages are loaded, sErrN1 is still Nothing. VB
+            ' If the failure happens before the messages are loaded, sErrClass is still Nothing. VB
             ' concatenation treats it as empty, so the entry holds just the exception text.
-            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrN1 & ex.Message)
+            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrClass & ex.Message)
             Try
                 oSmarTeam.Terminate()
             Catch
@@ -218,9 +219,9 @@ Module modMain
                 ' Comparing year, month and day separately matches any start time on today's date.
                 ' A task is left out only when it has both a result end date and progress of
                 ' exactly 100.
-                oSimpleQuery.SelectStatement = "SELECT BB." & s18 & ", BB.OBJECT_ID AS PMSOBJECTID, BB.CLASS_ID AS PMSCLASSID, " & _
+                oSimpleQuery.SelectStatement = "SELECT BB." & sTaskNameColumn & ", BB.OBJECT_ID AS PMSOBJECTID, BB.CLASS_ID AS PMSCLASSID, " & _
                         "AA.OBJECT_ID, AA.LOGIN, AA.FIRST_NAME, AA.USER_EMAIL, BB.CN_PROGRESS, BB.CN_PLAN_END, " & _
-                        " CC." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", CC." & s22 & _
+                        " CC." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", CC." & sPrjNameColumn & _
                         " FROM " & oUserClass.TableName & " AA, " & oTask.TableName & " BB, " & oPrjClass.TableName & " CC, PMS_TASKUSER DD " & _
                         " WHERE BB.OBJECT_ID = DD.CN_TASK_ID AND DD.CN_RELUSER_ID = AA.OBJECT_ID AND " & _
                         "BB.CN_PROJECT_ID = CC.OBJECT_ID AND  BB.CLASS_ID = " & oTaskClass.ClassId & _
@@ -230,9 +231,9 @@ Module modMain
             ElseIf oSmSession.Database.DatabaseType = 2 Then
                 ' Formatting both dates as text drops the time part, so this matches the same day
                 ' as the branch above.
-                oSimpleQuery.SelectStatement = "SELECT BB." & s18 & ", BB.OBJECT_ID AS PMSOBJECTID, BB.CLASS_ID AS PMSCLASSID, " & _
+                oSimpleQuery.SelectStatement = "SELECT BB." & sTaskNameColumn & ", BB.OBJECT_ID AS PMSOBJECTID, BB.CLASS_ID AS PMSCLASSID, " & _
                         "AA.OBJECT_ID, AA.LOGIN, AA.FIRST_NAME, AA.USER_EMAIL, BB.CN_PROGRESS, BB.CN_PLAN_END, " & _
-                        " CC." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", CC." & s22 & _
+                        " CC." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", CC." & sPrjNameColumn & _
                         " FROM " & oUserClass.TableName & " AA, " & oTask.TableName & " BB, " & oPrjClass.TableName & " CC, PMS_TASKUSER DD " & _
                         " WHERE BB.OBJECT_ID = DD.CN_TASK_ID AND DD.CN_RELUSER_ID = AA.OBJECT_ID AND " & _
                         "BB.CN_PROJECT_ID = CC.OBJECT_ID AND  BB.CLASS_ID = " & oTaskClass.ClassId & _
@@ -243,7 +244,7 @@ Module modMain
             'Run
             oSimpleQuery.Run()
         Catch ex As Exception
-            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrN2 & ex.Message)
+            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrTask & ex.Message)
             Try
                 oSmarTeam.Terminate()
             Catch
@@ -265,33 +266,33 @@ Module modMain
                 ' lPreno starts at 0 to mean "no user yet", which relies on user object ids being
                 ' above 0.
                 If lPreno = oSimpleQuery.QueryResult.Value("OBJECT_ID", i) Then
-                    sBody = sBody & vbCrLf & vbCrLf & s15 & vbCrLf & s9 & oSimpleQuery.QueryResult.ValueAsString(CommonModule2.GetRealName(oSmSession, "PRJ_ID"), i) & _
-                                vbCrLf & s10 & oSimpleQuery.QueryResult.ValueAsString(s22, i) & _
-                                vbCrLf & s16 & oSimpleQuery.QueryResult.ValueAsString(s18, i) & _
-                                vbCrLf & s19 & oSimpleQuery.QueryResult.ValueAsString("CN_PLAN_END", i) & _
+                    sBody = sBody & vbCrLf & vbCrLf & sTaskInfoHeading & vbCrLf & sProjectNoLabel & oSimpleQuery.QueryResult.ValueAsString(CommonModule2.GetRealName(oSmSession, "PRJ_ID"), i) & _
+                                vbCrLf & sProjectNameLabel & oSimpleQuery.QueryResult.ValueAsString(sPrjNameColumn, i) & _
+                                vbCrLf & sTaskNameLabel & oSimpleQuery.QueryResult.ValueAsString(sTaskNameColumn, i) & _
+                                vbCrLf & sTargetFinishLabel & oSimpleQuery.QueryResult.ValueAsString("CN_PLAN_END", i) & _
                                 vbCrLf & "URL : http://" & sServer & "/WebEditor/Views/Object/?CID=" & oSimpleQuery.QueryResult.ValueAsString("PMSCLASSID", i) & "&&OID=" & oSimpleQuery.QueryResult.ValueAsString("PMSOBJECTID", i) & "&MODE=so"
                 Else
                     If lPreno > 0 Then
                         ' The sender is the logged-in job user's own address. The recipient is the
                         ' address of the user whose group is being closed.
-                        modSendMail.sendMail(oSmSession, oSmSession.UserMetaInfo.User.Data.ValueAsString("USER_EMAIL"), sPreEmail, s17, sBody)
+                        modSendMail.sendMail(oSmSession, oSmSession.UserMetaInfo.User.Data.ValueAsString("USER_EMAIL"), sPreEmail, sTodaySubject, sBody)
                     End If
                     lPreno = oSimpleQuery.QueryResult.Value("OBJECT_ID", i)
                     sPreEmail = oSimpleQuery.QueryResult.ValueAsString("USER_EMAIL", i)
-                    sBody = s8 & vbCrLf & vbCrLf & vbCrLf & s15 & vbCrLf & s9 & oSimpleQuery.QueryResult.ValueAsString(CommonModule2.GetRealName(oSmSession, "PRJ_ID"), i) & _
-                                vbCrLf & s10 & oSimpleQuery.QueryResult.ValueAsString(s22, i) & _
-                                vbCrLf & s16 & oSimpleQuery.QueryResult.ValueAsString(s18, i) & _
-                                vbCrLf & s19 & oSimpleQuery.QueryResult.ValueAsString("CN_PLAN_END", i) & _
+                    sBody = sTodayIntro & vbCrLf & vbCrLf & vbCrLf & sTaskInfoHeading & vbCrLf & sProjectNoLabel & oSimpleQuery.QueryResult.ValueAsString(CommonModule2.GetRealName(oSmSession, "PRJ_ID"), i) & _
+                                vbCrLf & sProjectNameLabel & oSimpleQuery.QueryResult.ValueAsString(sPrjNameColumn, i) & _
+                                vbCrLf & sTaskNameLabel & oSimpleQuery.QueryResult.ValueAsString(sTaskNameColumn, i) & _
+                                vbCrLf & sTargetFinishLabel & oSimpleQuery.QueryResult.ValueAsString("CN_PLAN_END", i) & _
                                 vbCrLf & "URL : http://" & sServer & "/WebEditor/Views/Object/?CID=" & oSimpleQuery.QueryResult.ValueAsString("PMSCLASSID", i) & "&&OID=" & oSimpleQuery.QueryResult.ValueAsString("PMSOBJECTID", i) & "&MODE=so"
                 End If
             Next
 
             ' This sends the last user's group. With no rows, lPreno stays 0 and nothing is sent.
             If lPreno > 0 Then
-                modSendMail.sendMail(oSmSession, oSmSession.UserMetaInfo.User.Data.ValueAsString("USER_EMAIL"), sPreEmail, s17, sBody)
+                modSendMail.sendMail(oSmSession, oSmSession.UserMetaInfo.User.Data.ValueAsString("USER_EMAIL"), sPreEmail, sTodaySubject, sBody)
             End If
         Catch ex As Exception
-            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrN2 & ex.Message)
+            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrTask & ex.Message)
             Try
                 oSmarTeam.Terminate()
             Catch
@@ -319,17 +320,17 @@ Module modMain
                 ' today only counts as delayed once that time has passed. No state is kept between
                 ' runs, so every run mails every delayed task again. A task at or above 100
                 ' progress without a result end date still counts as delayed.
-                oSimpleQuery.SelectStatement = "SELECT BB." & s18 & ",  BB.OBJECT_ID AS PMSOBJECTID, BB.CLASS_ID AS PMSCLASSID, " & _
+                oSimpleQuery.SelectStatement = "SELECT BB." & sTaskNameColumn & ",  BB.OBJECT_ID AS PMSOBJECTID, BB.CLASS_ID AS PMSCLASSID, " & _
                            "AA.OBJECT_ID, AA.LOGIN, AA.FIRST_NAME, AA.USER_EMAIL, BB.CN_PROGRESS, BB.CN_PLAN_END, " & _
-                           " CC." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", CC." & s22 & _
+                           " CC." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", CC." & sPrjNameColumn & _
                            " FROM " & oUserClass.TableName & " AA, " & oTask.TableName & " BB, " & oPrjClass.TableName & " CC, PMS_TASKUSER DD " & _
                            " WHERE BB.OBJECT_ID = DD.CN_TASK_ID AND DD.CN_RELUSER_ID = AA.OBJECT_ID AND " & _
                            "BB.CN_PROJECT_ID = CC.OBJECT_ID AND  BB.CLASS_ID = " & oTaskClass.ClassId & _
                            " AND BB.CN_PLAN_END < GETDATE() AND NOT(BB.CN_RESULT_END IS NOT NULL AND BB.CN_PROGRESS >= 100) ORDER BY AA.OBJECT_ID"
             ElseIf oSmSession.Database.DatabaseType = 2 Then
-                oSimpleQuery.SelectStatement = "SELECT BB." & s18 & ",  BB.OBJECT_ID AS PMSOBJECTID, BB.CLASS_ID AS PMSCLASSID, " & _
+                oSimpleQuery.SelectStatement = "SELECT BB." & sTaskNameColumn & ",  BB.OBJECT_ID AS PMSOBJECTID, BB.CLASS_ID AS PMSCLASSID, " & _
                            "AA.OBJECT_ID, AA.LOGIN, AA.FIRST_NAME, AA.USER_EMAIL, BB.CN_PROGRESS, BB.CN_PLAN_END, " & _
-                           " CC." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", CC." & s22 & _
+                           " CC." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", CC." & sPrjNameColumn & _
                            " FROM " & oUserClass.TableName & " AA, " & oTask.TableName & " BB, " & oPrjClass.TableName & " CC, PMS_TASKUSER DD " & _
                            " WHERE BB.OBJECT_ID = DD.CN_TASK_ID AND DD.CN_RELUSER_ID = AA.OBJECT_ID AND " & _
                            "BB.CN_PROJECT_ID = CC.OBJECT_ID AND  BB.CLASS_ID = " & oTaskClass.ClassId & _
@@ -339,7 +340,7 @@ Module modMain
             'Run
             oSimpleQuery.Run()
         Catch ex As Exception
-            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrN2 & ex.Message)
+            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrTask & ex.Message)
             Try
                 oSmarTeam.Terminate()
             Catch
@@ -356,34 +357,34 @@ Module modMain
             For i = 0 To oSimpleQuery.QueryResult.RecordCount - 1
                 If lPreno = oSimpleQuery.QueryResult.Value("OBJECT_ID", i) Then
                     ' Same grouping as phase 1, with a progress line added to each task.
-                    sBody = sBody & vbCrLf & vbCrLf & s15 & vbCrLf & s9 & oSimpleQuery.QueryResult.ValueAsString(CommonModule2.GetRealName(oSmSession, "PRJ_ID"), i) & _
-                                vbCrLf & s10 & oSimpleQuery.QueryResult.ValueAsString(s22, i) & _
-                                vbCrLf & s16 & oSimpleQuery.QueryResult.ValueAsString(s18, i) & _
-                                vbCrLf & s13 & oSimpleQuery.QueryResult.ValueAsString("CN_PROGRESS", i) & _
-                                vbCrLf & s19 & oSimpleQuery.QueryResult.ValueAsString("CN_PLAN_END", i) & _
+                    sBody = sBody & vbCrLf & vbCrLf & sTaskInfoHeading & vbCrLf & sProjectNoLabel & oSimpleQuery.QueryResult.ValueAsString(CommonModule2.GetRealName(oSmSession, "PRJ_ID"), i) & _
+                                vbCrLf & sProjectNameLabel & oSimpleQuery.QueryResult.ValueAsString(sPrjNameColumn, i) & _
+                                vbCrLf & sTaskNameLabel & oSimpleQuery.QueryResult.ValueAsString(sTaskNameColumn, i) & _
+                                vbCrLf & sProgressLabel & oSimpleQuery.QueryResult.ValueAsString("CN_PROGRESS", i) & _
+                                vbCrLf & sTargetFinishLabel & oSimpleQuery.QueryResult.ValueAsString("CN_PLAN_END", i) & _
                                 vbCrLf & "URL : http://" & sServer & "/WebEditor/Views/Object/?CID=" & oSimpleQuery.QueryResult.ValueAsString("PMSCLASSID", i) & "&&OID=" & oSimpleQuery.QueryResult.ValueAsString("PMSOBJECTID", i) & "&MODE=so"
                 Else
                     If lPreno > 0 Then
-                        modSendMail.sendMail(oSmSession, oSmSession.UserMetaInfo.User.Data.ValueAsString("USER_EMAIL"), sPreEmail, s20, sBody)
+                        modSendMail.sendMail(oSmSession, oSmSession.UserMetaInfo.User.Data.ValueAsString("USER_EMAIL"), sPreEmail, sDelayedSubject, sBody)
                     End If
                     lPreno = oSimpleQuery.QueryResult.Value("OBJECT_ID", i)
                     sPreEmail = oSimpleQuery.QueryResult.ValueAsString("USER_EMAIL", i)
                     ' The first task block of each mail is preceded by the delayed-task heading
                     ' and the request to update after finishing.
-                    sBody = s14 & vbCrLf & s3 & vbCrLf & vbCrLf & s15 & vbCrLf & s9 & oSimpleQuery.QueryResult.ValueAsString(CommonModule2.GetRealName(oSmSession, "PRJ_ID"), i) & _
-                                vbCrLf & s10 & oSimpleQuery.QueryResult.ValueAsString(s22, i) & _
-                                vbCrLf & s16 & oSimpleQuery.QueryResult.ValueAsString(s18, i) & _
-                                vbCrLf & s13 & oSimpleQuery.QueryResult.ValueAsString("CN_PROGRESS", i) & _
-                                vbCrLf & s19 & oSimpleQuery.QueryResult.ValueAsString("CN_PLAN_END", i) & _
+                    sBody = sDelayedIntro & vbCrLf & sUpdateRequest & vbCrLf & vbCrLf & sTaskInfoHeading & vbCrLf & sProjectNoLabel & oSimpleQuery.QueryResult.ValueAsString(CommonModule2.GetRealName(oSmSession, "PRJ_ID"), i) & _
+                                vbCrLf & sProjectNameLabel & oSimpleQuery.QueryResult.ValueAsString(sPrjNameColumn, i) & _
+                                vbCrLf & sTaskNameLabel & oSimpleQuery.QueryResult.ValueAsString(sTaskNameColumn, i) & _
+                                vbCrLf & sProgressLabel & oSimpleQuery.QueryResult.ValueAsString("CN_PROGRESS", i) & _
+                                vbCrLf & sTargetFinishLabel & oSimpleQuery.QueryResult.ValueAsString("CN_PLAN_END", i) & _
                                 vbCrLf & "URL : http://" & sServer & "/WebEditor/Views/Object/?CID=" & oSimpleQuery.QueryResult.ValueAsString("PMSCLASSID", i) & "&&OID=" & oSimpleQuery.QueryResult.ValueAsString("PMSOBJECTID", i) & "&MODE=so"
                 End If
             Next
 
             If lPreno > 0 Then
-                modSendMail.sendMail(oSmSession, oSmSession.UserMetaInfo.User.Data.ValueAsString("USER_EMAIL"), sPreEmail, s20, sBody)
+                modSendMail.sendMail(oSmSession, oSmSession.UserMetaInfo.User.Data.ValueAsString("USER_EMAIL"), sPreEmail, sDelayedSubject, sBody)
             End If
         Catch ex As Exception
-            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrN8 & ex.Message)
+            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrSend & ex.Message)
             Try
                 oSmarTeam.Terminate()
             Catch
@@ -411,9 +412,9 @@ Module modMain
                 ' their CN_RELUSER_ID comes back null. The project-user link may hold the project
                 ' on either end, hence the two alternatives, each taking the PM C from the other
                 ' end. CN_LINK_TYPE keeps only links of the PM role.
-                oSimpleQuery.SelectStatement = "SELECT C.OBJECT_ID, A." & s18 & ", " & _
+                oSimpleQuery.SelectStatement = "SELECT C.OBJECT_ID, A." & sTaskNameColumn & ", " & _
                     " A.OBJECT_ID AS PMSOBJECTID, A.CLASS_ID AS PMSCLASSID, A.CN_PROGRESS, A.CN_PLAN_END, A.CN_RESULT_END, C.LOGIN, C.USER_EMAIL, " & _
-                    " B.CN_RELUSER_ID, D." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", D." & s22 & _
+                    " B.CN_RELUSER_ID, D." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", D." & sPrjNameColumn & _
                     " FROM " & oTask.TableName & " A, PMS_TASKUSER B, " & oUserClass.TableName & " C, " & oPrjClass.TableName & " D, " & oLinkClass.TableName & " F " & _
                     " WHERE A.CN_PLAN_END < GETDATE() AND NOT (A.CN_RESULT_END IS NOT NULL AND A.CN_PROGRESS >= 100) AND " & _
                     " A.OBJECT_ID *=B.CN_TASK_ID AND A.CN_PROJECT_ID = D.OBJECT_ID AND  " & _
@@ -423,11 +424,11 @@ Module modMain
             ElseIf oSmSession.Database.DatabaseType = 2 Then
                 ' The inner select does the same outer join in ANSI form, so the outer query reads
                 ' CN_RELUSER_ID from the derived table A.
-                oSimpleQuery.SelectStatement = "SELECT C.OBJECT_ID, A." & s18 & ", " & _
+                oSimpleQuery.SelectStatement = "SELECT C.OBJECT_ID, A." & sTaskNameColumn & ", " & _
                      " A.OBJECT_ID AS PMSOBJECTID, A.CLASS_ID AS PMSCLASSID, A.CN_PROGRESS, A.CN_PLAN_END, A.CN_RESULT_END, C.LOGIN, C.USER_EMAIL, " & _
-                     " A.CN_RELUSER_ID, D." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", D." & s22 & _
+                     " A.CN_RELUSER_ID, D." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", D." & sPrjNameColumn & _
                      " FROM " & oUserClass.TableName & " C, " & oPrjClass.TableName & " D, " & oLinkClass.TableName & " F , " & _
-                     "(select A.CLASS_ID, A.OBJECT_ID, A.CN_PROJECT_ID, A." & s18 & ", A.CN_PROGRESS, A.CN_PLAN_END, A.CN_RESULT_END, B.CN_RELUSER_ID FROM " & oTask.TableName & " A LEFT OUTER JOIN PMS_TASKUSER B on A.OBJECT_ID =B.CN_TASK_ID ) A " & _
+                     "(select A.CLASS_ID, A.OBJECT_ID, A.CN_PROJECT_ID, A." & sTaskNameColumn & ", A.CN_PROGRESS, A.CN_PLAN_END, A.CN_RESULT_END, B.CN_RELUSER_ID FROM " & oTask.TableName & " A LEFT OUTER JOIN PMS_TASKUSER B on A.OBJECT_ID =B.CN_TASK_ID ) A " & _
                      " WHERE A.CN_PLAN_END < SYSDATE AND NOT (A.CN_RESULT_END IS NOT NULL AND A.CN_PROGRESS >= 100) AND " & _
                      " A.CN_PROJECT_ID = D.OBJECT_ID AND  ((D.OBJECT_ID = F.OBJECT_ID1 AND F.CLASS_ID1 = " & oLeafClass.ClassId & " AND C.OBJECT_ID = F.OBJECT_ID2" & _
                      ") OR (D.OBJECT_ID = F.OBJECT_ID2 AND F.CLASS_ID2 = " & oLeafClass.ClassId & " AND C.OBJECT_ID = F.OBJECT_ID1))  AND F.CN_LINK_TYPE = " & sLt.ItemByUniqueName(CommonModule2.GetUserRole(CommonModule2.UserRole.PM)).Id & _
@@ -437,7 +438,7 @@ Module modMain
             'Run
             oSimpleQuery.Run()
         Catch ex As Exception
-            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrN2 & ex.Message)
+            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrTask & ex.Message)
             Try
                 oSmarTeam.Terminate()
             Catch
@@ -458,43 +459,43 @@ Module modMain
                 ' When no user object comes back, the owner line shows the "no assigned user"
                 ' text.
                 If iObjectId Is Nothing Then
-                    sUser = s2
+                    sUser = sNoUser
                 Else
                     sUser = iObjectId.Data.ValueAsString("LOGIN") & " - " & iObjectId.Data.ValueAsString("FIRST_NAME")
                 End If
                 ' Rows are grouped by the recipient's OBJECT_ID and, within one recipient, ordered
                 ' by task OBJECT_ID.
                 If lPreno = oSimpleQuery.QueryResult.Value("OBJECT_ID", i) Then
-                    sBody = sBody & vbCrLf & vbCrLf & s15 & vbCrLf & s9 & oSimpleQuery.QueryResult.ValueAsString(CommonModule2.GetRealName(oSmSession, "PRJ_ID"), i) & _
-                             vbCrLf & s10 & oSimpleQuery.QueryResult.ValueAsString(s22, i) & _
-                             vbCrLf & s16 & oSimpleQuery.QueryResult.ValueAsString(s18, i) & _
-                             vbCrLf & s11 & sUser & _
-                             vbCrLf & s13 & oSimpleQuery.QueryResult.ValueAsString("CN_PROGRESS", i) & _
-                             vbCrLf & s19 & oSimpleQuery.QueryResult.ValueAsString("CN_PLAN_END", i) & _
+                    sBody = sBody & vbCrLf & vbCrLf & sTaskInfoHeading & vbCrLf & sProjectNoLabel & oSimpleQuery.QueryResult.ValueAsString(CommonModule2.GetRealName(oSmSession, "PRJ_ID"), i) & _
+                             vbCrLf & sProjectNameLabel & oSimpleQuery.QueryResult.ValueAsString(sPrjNameColumn, i) & _
+                             vbCrLf & sTaskNameLabel & oSimpleQuery.QueryResult.ValueAsString(sTaskNameColumn, i) & _
+                             vbCrLf & sOwnerLabel & sUser & _
+                             vbCrLf & sProgressLabel & oSimpleQuery.QueryResult.ValueAsString("CN_PROGRESS", i) & _
+                             vbCrLf & sTargetFinishLabel & oSimpleQuery.QueryResult.ValueAsString("CN_PLAN_END", i) & _
                              vbCrLf & "URL : http://" & sServer & "/WebEditor/Views/Object/?CID=" & oSimpleQuery.QueryResult.ValueAsString("PMSCLASSID", i) & "&&OID=" & oSimpleQuery.QueryResult.ValueAsString("PMSOBJECTID", i) & "&MODE=so"
                 Else
                     If lPreno > 0 Then
-                        modSendMail.sendMail(oSmSession, oSmSession.UserMetaInfo.User.Data.ValueAsString("USER_EMAIL"), sPreEmail, s20, sBody)
+                        modSendMail.sendMail(oSmSession, oSmSession.UserMetaInfo.User.Data.ValueAsString("USER_EMAIL"), sPreEmail, sDelayedSubject, sBody)
                     End If
                     lPreno = oSimpleQuery.QueryResult.Value("OBJECT_ID", i)
                     sPreEmail = oSimpleQuery.QueryResult.ValueAsString("USER_EMAIL", i)
                     ' The first block carries the delayed-task heading and the request to check
                     ' owner and task.
-                    sBody = s14 & vbCrLf & s12 & vbCrLf & vbCrLf & s15 & vbCrLf & s9 & oSimpleQuery.QueryResult.ValueAsString(CommonModule2.GetRealName(oSmSession, "PRJ_ID"), i) & _
-                               vbCrLf & s10 & oSimpleQuery.QueryResult.ValueAsString(s22, i) & _
-                               vbCrLf & s16 & oSimpleQuery.QueryResult.ValueAsString(s18, i) & _
-                               vbCrLf & s11 & sUser & _
-                               vbCrLf & s13 & oSimpleQuery.QueryResult.ValueAsString("CN_PROGRESS", i) & _
-                               vbCrLf & s19 & oSimpleQuery.QueryResult.ValueAsString("CN_PLAN_END", i) & _
+                    sBody = sDelayedIntro & vbCrLf & sCheckRequest & vbCrLf & vbCrLf & sTaskInfoHeading & vbCrLf & sProjectNoLabel & oSimpleQuery.QueryResult.ValueAsString(CommonModule2.GetRealName(oSmSession, "PRJ_ID"), i) & _
+                               vbCrLf & sProjectNameLabel & oSimpleQuery.QueryResult.ValueAsString(sPrjNameColumn, i) & _
+                               vbCrLf & sTaskNameLabel & oSimpleQuery.QueryResult.ValueAsString(sTaskNameColumn, i) & _
+                               vbCrLf & sOwnerLabel & sUser & _
+                               vbCrLf & sProgressLabel & oSimpleQuery.QueryResult.ValueAsString("CN_PROGRESS", i) & _
+                               vbCrLf & sTargetFinishLabel & oSimpleQuery.QueryResult.ValueAsString("CN_PLAN_END", i) & _
                                vbCrLf & "URL : http://" & sServer & "/WebEditor/Views/Object/?CID=" & oSimpleQuery.QueryResult.ValueAsString("PMSCLASSID", i) & "&&OID=" & oSimpleQuery.QueryResult.ValueAsString("PMSOBJECTID", i) & "&MODE=so"
                 End If
             Next
 
             If lPreno > 0 Then
-                modSendMail.sendMail(oSmSession, oSmSession.UserMetaInfo.User.Data.ValueAsString("USER_EMAIL"), sPreEmail, s20, sBody)
+                modSendMail.sendMail(oSmSession, oSmSession.UserMetaInfo.User.Data.ValueAsString("USER_EMAIL"), sPreEmail, sDelayedSubject, sBody)
             End If
         Catch ex As Exception
-            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrN8 & ex.Message)
+            System.Diagnostics.EventLog.WriteEntry("Mail Notification", sErrSend & ex.Message)
             Try
                 oSmarTeam.Terminate()
             Catch
