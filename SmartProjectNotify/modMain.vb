@@ -39,14 +39,14 @@ Module modMain
         Dim sNoUser, sUpdateRequest, sTodayIntro, sProjectNoLabel, sProjectNameLabel, sOwnerLabel, sCheckRequest As String
         Dim sProgressLabel, sDelayedIntro, sTaskInfoHeading, sTaskNameLabel, sTodaySubject, sTaskNameColumn, sTargetFinishLabel, sDelayedSubject As String
         Dim sPrjNameColumn As String
-        Dim oTaskClass, oTask, oUserClass, oPrjClass, oLeafClass, oLinkClass As SmApplic.ISmClass
+        Dim oTaskClass, oTaskSuperClass, oUserClass, oPrjClass, oLeafClass, oLinkClass As SmApplic.ISmClass
         Dim oSimpleQuery As SmApplic.ISmSimpleQuery
         Dim lPreno As Long
         Dim sPreEmail As String
-        Dim iObjectId As SmApplic.ISmObject
+        Dim oOwner As SmApplic.ISmObject
         Dim sUser As String
         Dim sServer As String
-        Dim sLt As SmApplic.ISmLookUpObjects
+        Dim oLinkTypes As SmApplic.ISmLookUpObjects
         Dim oNls As NlsUtility
         Dim sNlsFile As String
         Dim i As Integer
@@ -162,7 +162,7 @@ Module modMain
             oTaskClass = oSmSession.MetaInfo.SmClassByName(CommonModule2.GetRealName(oSmSession, "TASK_CLASS"))
             ' Every query below reads tasks from the superclass table and narrows them to the task
             ' class by CLASS_ID.
-            oTask = oSmSession.MetaInfo.SmClass(oTaskClass.SuperClassId)
+            oTaskSuperClass = oSmSession.MetaInfo.SmClass(oTaskClass.SuperClassId)
             'User
             oUserClass = oSmSession.MetaInfo.SmClassByName("Users")
             'Project
@@ -184,7 +184,7 @@ Module modMain
             '*************************
             'LookUpList
             '*************************
-            sLt = oSmSession.ObjectStore.GetLookUpList(CType(oSmSession.MetaInfo.SmClassByName(CommonModule2.GetClassName(oSmSession, CommonModule2.Classes.PrjUserRel)).Attributes.ItemByName("CN_LINK_TYPE").ReferencedClassId, Short))
+            oLinkTypes = oSmSession.ObjectStore.GetLookUpList(CType(oSmSession.MetaInfo.SmClassByName(CommonModule2.GetClassName(oSmSession, CommonModule2.Classes.PrjUserRel)).Attributes.ItemByName("CN_LINK_TYPE").ReferencedClassId, Short))
             '
             '*************************
             'Config
@@ -222,7 +222,7 @@ Module modMain
                 oSimpleQuery.SelectStatement = "SELECT BB." & sTaskNameColumn & ", BB.OBJECT_ID AS PMSOBJECTID, BB.CLASS_ID AS PMSCLASSID, " & _
                         "AA.OBJECT_ID, AA.LOGIN, AA.FIRST_NAME, AA.USER_EMAIL, BB.CN_PROGRESS, BB.CN_PLAN_END, " & _
                         " CC." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", CC." & sPrjNameColumn & _
-                        " FROM " & oUserClass.TableName & " AA, " & oTask.TableName & " BB, " & oPrjClass.TableName & " CC, PMS_TASKUSER DD " & _
+                        " FROM " & oUserClass.TableName & " AA, " & oTaskSuperClass.TableName & " BB, " & oPrjClass.TableName & " CC, PMS_TASKUSER DD " & _
                         " WHERE BB.OBJECT_ID = DD.CN_TASK_ID AND DD.CN_RELUSER_ID = AA.OBJECT_ID AND " & _
                         "BB.CN_PROJECT_ID = CC.OBJECT_ID AND  BB.CLASS_ID = " & oTaskClass.ClassId & _
                         " AND YEAR(BB.CN_PLAN_START) = YEAR(GETDATE()) AND MONTH(BB.CN_PLAN_START) = MONTH(GETDATE()) " & _
@@ -234,7 +234,7 @@ Module modMain
                 oSimpleQuery.SelectStatement = "SELECT BB." & sTaskNameColumn & ", BB.OBJECT_ID AS PMSOBJECTID, BB.CLASS_ID AS PMSCLASSID, " & _
                         "AA.OBJECT_ID, AA.LOGIN, AA.FIRST_NAME, AA.USER_EMAIL, BB.CN_PROGRESS, BB.CN_PLAN_END, " & _
                         " CC." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", CC." & sPrjNameColumn & _
-                        " FROM " & oUserClass.TableName & " AA, " & oTask.TableName & " BB, " & oPrjClass.TableName & " CC, PMS_TASKUSER DD " & _
+                        " FROM " & oUserClass.TableName & " AA, " & oTaskSuperClass.TableName & " BB, " & oPrjClass.TableName & " CC, PMS_TASKUSER DD " & _
                         " WHERE BB.OBJECT_ID = DD.CN_TASK_ID AND DD.CN_RELUSER_ID = AA.OBJECT_ID AND " & _
                         "BB.CN_PROJECT_ID = CC.OBJECT_ID AND  BB.CLASS_ID = " & oTaskClass.ClassId & _
                         " AND TO_CHAR(BB.CN_PLAN_START,'YYYY/MM/DD') = TO_CHAR(SYSDATE,'YYYY/MM/DD') " & _
@@ -323,7 +323,7 @@ Module modMain
                 oSimpleQuery.SelectStatement = "SELECT BB." & sTaskNameColumn & ",  BB.OBJECT_ID AS PMSOBJECTID, BB.CLASS_ID AS PMSCLASSID, " & _
                            "AA.OBJECT_ID, AA.LOGIN, AA.FIRST_NAME, AA.USER_EMAIL, BB.CN_PROGRESS, BB.CN_PLAN_END, " & _
                            " CC." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", CC." & sPrjNameColumn & _
-                           " FROM " & oUserClass.TableName & " AA, " & oTask.TableName & " BB, " & oPrjClass.TableName & " CC, PMS_TASKUSER DD " & _
+                           " FROM " & oUserClass.TableName & " AA, " & oTaskSuperClass.TableName & " BB, " & oPrjClass.TableName & " CC, PMS_TASKUSER DD " & _
                            " WHERE BB.OBJECT_ID = DD.CN_TASK_ID AND DD.CN_RELUSER_ID = AA.OBJECT_ID AND " & _
                            "BB.CN_PROJECT_ID = CC.OBJECT_ID AND  BB.CLASS_ID = " & oTaskClass.ClassId & _
                            " AND BB.CN_PLAN_END < GETDATE() AND NOT(BB.CN_RESULT_END IS NOT NULL AND BB.CN_PROGRESS >= 100) ORDER BY AA.OBJECT_ID"
@@ -331,7 +331,7 @@ Module modMain
                 oSimpleQuery.SelectStatement = "SELECT BB." & sTaskNameColumn & ",  BB.OBJECT_ID AS PMSOBJECTID, BB.CLASS_ID AS PMSCLASSID, " & _
                            "AA.OBJECT_ID, AA.LOGIN, AA.FIRST_NAME, AA.USER_EMAIL, BB.CN_PROGRESS, BB.CN_PLAN_END, " & _
                            " CC." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", CC." & sPrjNameColumn & _
-                           " FROM " & oUserClass.TableName & " AA, " & oTask.TableName & " BB, " & oPrjClass.TableName & " CC, PMS_TASKUSER DD " & _
+                           " FROM " & oUserClass.TableName & " AA, " & oTaskSuperClass.TableName & " BB, " & oPrjClass.TableName & " CC, PMS_TASKUSER DD " & _
                            " WHERE BB.OBJECT_ID = DD.CN_TASK_ID AND DD.CN_RELUSER_ID = AA.OBJECT_ID AND " & _
                            "BB.CN_PROJECT_ID = CC.OBJECT_ID AND  BB.CLASS_ID = " & oTaskClass.ClassId & _
                            " AND BB.CN_PLAN_END < SYSDATE AND NOT(BB.CN_RESULT_END IS NOT NULL AND BB.CN_PROGRESS >= 100) ORDER BY AA.OBJECT_ID"
@@ -415,11 +415,11 @@ Module modMain
                 oSimpleQuery.SelectStatement = "SELECT C.OBJECT_ID, A." & sTaskNameColumn & ", " & _
                     " A.OBJECT_ID AS PMSOBJECTID, A.CLASS_ID AS PMSCLASSID, A.CN_PROGRESS, A.CN_PLAN_END, A.CN_RESULT_END, C.LOGIN, C.USER_EMAIL, " & _
                     " B.CN_RELUSER_ID, D." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", D." & sPrjNameColumn & _
-                    " FROM " & oTask.TableName & " A, PMS_TASKUSER B, " & oUserClass.TableName & " C, " & oPrjClass.TableName & " D, " & oLinkClass.TableName & " F " & _
+                    " FROM " & oTaskSuperClass.TableName & " A, PMS_TASKUSER B, " & oUserClass.TableName & " C, " & oPrjClass.TableName & " D, " & oLinkClass.TableName & " F " & _
                     " WHERE A.CN_PLAN_END < GETDATE() AND NOT (A.CN_RESULT_END IS NOT NULL AND A.CN_PROGRESS >= 100) AND " & _
                     " A.OBJECT_ID *=B.CN_TASK_ID AND A.CN_PROJECT_ID = D.OBJECT_ID AND  " & _
                     "((D.OBJECT_ID = F.OBJECT_ID1 AND F.CLASS_ID1 = " & oLeafClass.ClassId & " AND C.OBJECT_ID = F.OBJECT_ID2" & _
-                    ") OR (D.OBJECT_ID = F.OBJECT_ID2 AND F.CLASS_ID2 = " & oLeafClass.ClassId & " AND C.OBJECT_ID = F.OBJECT_ID1))  AND F.CN_LINK_TYPE = " & sLt.ItemByUniqueName(CommonModule2.GetUserRole(CommonModule2.UserRole.PM)).Id & _
+                    ") OR (D.OBJECT_ID = F.OBJECT_ID2 AND F.CLASS_ID2 = " & oLeafClass.ClassId & " AND C.OBJECT_ID = F.OBJECT_ID1))  AND F.CN_LINK_TYPE = " & oLinkTypes.ItemByUniqueName(CommonModule2.GetUserRole(CommonModule2.UserRole.PM)).Id & _
                     " AND A.CLASS_ID = " & oTaskClass.ClassId & " ORDER BY C.OBJECT_ID, A.OBJECT_ID"
             ElseIf oSmSession.Database.DatabaseType = 2 Then
                 ' The inner select does the same outer join in ANSI form, so the outer query reads
@@ -428,10 +428,10 @@ Module modMain
                      " A.OBJECT_ID AS PMSOBJECTID, A.CLASS_ID AS PMSCLASSID, A.CN_PROGRESS, A.CN_PLAN_END, A.CN_RESULT_END, C.LOGIN, C.USER_EMAIL, " & _
                      " A.CN_RELUSER_ID, D." & CommonModule2.GetRealName(oSmSession, "PRJ_ID") & ", D." & sPrjNameColumn & _
                      " FROM " & oUserClass.TableName & " C, " & oPrjClass.TableName & " D, " & oLinkClass.TableName & " F , " & _
-                     "(select A.CLASS_ID, A.OBJECT_ID, A.CN_PROJECT_ID, A." & sTaskNameColumn & ", A.CN_PROGRESS, A.CN_PLAN_END, A.CN_RESULT_END, B.CN_RELUSER_ID FROM " & oTask.TableName & " A LEFT OUTER JOIN PMS_TASKUSER B on A.OBJECT_ID =B.CN_TASK_ID ) A " & _
+                     "(select A.CLASS_ID, A.OBJECT_ID, A.CN_PROJECT_ID, A." & sTaskNameColumn & ", A.CN_PROGRESS, A.CN_PLAN_END, A.CN_RESULT_END, B.CN_RELUSER_ID FROM " & oTaskSuperClass.TableName & " A LEFT OUTER JOIN PMS_TASKUSER B on A.OBJECT_ID =B.CN_TASK_ID ) A " & _
                      " WHERE A.CN_PLAN_END < SYSDATE AND NOT (A.CN_RESULT_END IS NOT NULL AND A.CN_PROGRESS >= 100) AND " & _
                      " A.CN_PROJECT_ID = D.OBJECT_ID AND  ((D.OBJECT_ID = F.OBJECT_ID1 AND F.CLASS_ID1 = " & oLeafClass.ClassId & " AND C.OBJECT_ID = F.OBJECT_ID2" & _
-                     ") OR (D.OBJECT_ID = F.OBJECT_ID2 AND F.CLASS_ID2 = " & oLeafClass.ClassId & " AND C.OBJECT_ID = F.OBJECT_ID1))  AND F.CN_LINK_TYPE = " & sLt.ItemByUniqueName(CommonModule2.GetUserRole(CommonModule2.UserRole.PM)).Id & _
+                     ") OR (D.OBJECT_ID = F.OBJECT_ID2 AND F.CLASS_ID2 = " & oLeafClass.ClassId & " AND C.OBJECT_ID = F.OBJECT_ID1))  AND F.CN_LINK_TYPE = " & oLinkTypes.ItemByUniqueName(CommonModule2.GetUserRole(CommonModule2.UserRole.PM)).Id & _
                      " AND A.CLASS_ID = " & oTaskClass.ClassId & " ORDER BY C.OBJECT_ID, A.OBJECT_ID"
             End If
 
@@ -455,13 +455,13 @@ Module modMain
             For i = 0 To oSimpleQuery.QueryResult.RecordCount - 1
                 ' The owner is looked up once per row, before grouping. CInt throws for an id
                 ' beyond the Integer range, which ends this phase through the catch below.
-                iObjectId = oSmSession.ObjectStore.RetrieveObject(oUserClass.ClassId, CInt(CLng(Val(oSimpleQuery.QueryResult.Value("CN_RELUSER_ID", i)))))
+                oOwner = oSmSession.ObjectStore.RetrieveObject(oUserClass.ClassId, CInt(Val(oSimpleQuery.QueryResult.Value("CN_RELUSER_ID", i))))
                 ' When no user object comes back, the owner line shows the "no assigned user"
                 ' text.
-                If iObjectId Is Nothing Then
+                If oOwner Is Nothing Then
                     sUser = sNoUser
                 Else
-                    sUser = iObjectId.Data.ValueAsString("LOGIN") & " - " & iObjectId.Data.ValueAsString("FIRST_NAME")
+                    sUser = oOwner.Data.ValueAsString("LOGIN") & " - " & oOwner.Data.ValueAsString("FIRST_NAME")
                 End If
                 ' Rows are grouped by the recipient's OBJECT_ID and, within one recipient, ordered
                 ' by task OBJECT_ID.
