@@ -46,7 +46,7 @@ namespace APQP
             // HTTP 1.0.
             Response.AddHeader("Pragma", "no-cache");
             // Set the content type before writing so the chart component parses the body as XML.
-            Response.ContentType = ("text/xml");
+            Response.ContentType = "text/xml";
             // The chart XML must already be in session under this key; if it is missing, the
             // response is empty XML rather than an error.
             Response.Write(Session["FMEAChartXmlData"]);
@@ -56,11 +56,8 @@ namespace APQP
         /// </summary>
         private string EncodeFilename(string filename)
         {
-            string ret;
             char[] chars = filename.ToCharArray();
-            string xmlenc = new string(chars);
-            ret = xmlenc;
-            return ret;
+            return new string(chars);
         }
         /// <summary>
         /// Any character outside ASCII becomes '?' before widening, so the text is not
@@ -69,15 +66,12 @@ namespace APQP
         private string Ascii2Unicode(string Src)
         {
             System.Text.Encoding ASCII = System.Text.Encoding.ASCII;
-            string ret;
             byte[] Sorce;
             System.Text.Encoding Unicode = System.Text.Encoding.Unicode;
             Sorce = ASCII.GetBytes(Src);
             byte[] Target = System.Text.Encoding.Convert(ASCII, Unicode, Sorce);
-            char[] Target1Ch = Unicode.GetChars(Target);
-            string str = new string(Target1Ch);
-            ret = str;
-            return ret;
+            char[] TargetChars = Unicode.GetChars(Target);
+            return new string(TargetChars);
         }
     }
 }
