@@ -1232,7 +1232,7 @@ namespace ISPDS9ServerUI
                 while ( OEMListAutho.SelectedItems.Count > 0 );
             }
             // Runs whether or not any rows were removed.
-            OEMListClientAutho_CollectionChanged(); 
+            OEMListAutho_CollectionChanged(); 
         }
 
         private void OEMButtonSelectAll_Click(object sender, System.EventArgs e)
@@ -1272,7 +1272,7 @@ namespace ISPDS9ServerUI
             }
 
             // Runs whether or not any file rows were selected.
-            OEMListClientAutho_CollectionChanged();
+            OEMListAutho_CollectionChanged();
         }
 
         private void SuppButtonOpen_Click(object sender, System.EventArgs e)
@@ -1301,7 +1301,7 @@ namespace ISPDS9ServerUI
         private void OEMButtonAddClient_Click(object sender, System.EventArgs e)
         {
             OEMListAutho.Items.Add( new ListViewItem( new string[] { OEMMacText.Text, OEMPuIPAddressControl.Text, OEMPriIPAddressControl.Text, OEMTextBoxComment.Text } ));
-            OEMListClientAutho_CollectionChanged();
+            OEMListAutho_CollectionChanged();
         }
 
         private void SuppListClientAutho_CollectionChanged()
@@ -1309,7 +1309,7 @@ namespace ISPDS9ServerUI
             SuppTextBoxAutho.Text = SuppListClientAutho.Items.Count.ToString();
         }
 
-        private void OEMListClientAutho_CollectionChanged()
+        private void OEMListAutho_CollectionChanged()
         {
             OEMTextBoxAutho.Text = OEMListAutho.Items.Count.ToString();
         }
@@ -1333,7 +1333,7 @@ namespace ISPDS9ServerUI
         private void OEMButtonImport_Click(object sender, System.EventArgs e)
         {
             ListStoredClients(OEMRegKey, "AuthorizedClients", OEMListAutho);
-            OEMListClientAutho_CollectionChanged();
+            OEMListAutho_CollectionChanged();
         }
 
         private void SuppUpdateConnected_Click(object sender, System.EventArgs e)
