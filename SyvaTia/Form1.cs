@@ -302,7 +302,7 @@ namespace SyvaTia
         /// </summary>
         private void SelectOriginButton_Click(object sender, System.EventArgs e) {
 	        OriginBrowserDialog.ShowDialog();
-	        OriginPathTextBox.Text = OriginBrowserDialog.SelectedPath.ToString();
+	        OriginPathTextBox.Text = OriginBrowserDialog.SelectedPath;
             //If from directory is not an empty string and to directory is not an empty string check for subdirectory and enable buttons:
             if (OriginPathTextBox.Text.Length != 0 && DestinationPathTextBox.Text.Length != 0)
             {
@@ -342,7 +342,7 @@ namespace SyvaTia
         /// </summary>
         private void SelectDestinationButton_Click(object sender, System.EventArgs e) {
             DestinationBrowserDialog.ShowDialog();
-            DestinationPathTextBox.Text = DestinationBrowserDialog.SelectedPath.ToString();
+            DestinationPathTextBox.Text = DestinationBrowserDialog.SelectedPath;
             //If from directory is not an empty string and to directory is not an empty string check for subdirectory and enable buttons:
             if (OriginPathTextBox.Text.Length != 0 && DestinationPathTextBox.Text.Length != 0)
             {
