@@ -43,7 +43,7 @@ namespace vbSendMail {
                         137});
             // Throws a COMException if the component exposes no connection point for this IID.
             m_ConnectionPointContainer.FindConnectionPoint(ref RefIID, out Private_ConnectionPoint);
-            m_ConnectionPoint = ((System.Runtime.InteropServices.ComTypes.IConnectionPoint)(Private_ConnectionPoint));
+            m_ConnectionPoint = Private_ConnectionPoint;
             // A fresh list replaces whatever a prior Init left, since both are rebuilt together.
             m_aEventSinkHelpers = new System.Collections.ArrayList();
         }

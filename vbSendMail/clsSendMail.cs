@@ -17,7 +17,7 @@ namespace vbSendMail
 	{
 		/// <summary>
 		/// Shutdown is a method with its own DispId, separate from the property ids below; it is
-		/// declared here but nothing shown calls it.
+		/// declared here but nothing in this project calls it.
 		/// </summary>
 		[DispId(1610809370)]
 		void Shutdown();
