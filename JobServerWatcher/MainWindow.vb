@@ -26,7 +26,7 @@ Public Class MainWindow
 
 
 #Region "Sub StartButton"
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartButton.Click
+    Private Sub StartButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartButton.Click
         ' The text is converted implicitly to milliseconds. A non-numeric or non-positive value
         ' is refused, and watching does not start.
         If Not IsNumeric(TimerIntervall.Text) OrElse Val(TimerIntervall.Text) <= 0 Then
@@ -261,8 +261,8 @@ Public Class MainWindow
         Me.Show()
     End Sub
 #End Region
-#Region "Sub StatusBar1 Panelclick"
-    Private Sub StatusBar1_PanelClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.StatusBarPanelClickEventArgs) Handles TheStatusBar.PanelClick
+#Region "Sub TheStatusBar Panelclick"
+    Private Sub TheStatusBar_PanelClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.StatusBarPanelClickEventArgs) Handles TheStatusBar.PanelClick
 
 
     End Sub
