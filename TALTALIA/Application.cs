@@ -76,7 +76,7 @@ namespace TALTALIA
             try
             {
                 // Set language treads
-                SetTreadLanguageromSmSession(smSession);
+                SetThreadLanguageFromSmSession(smSession);
 
                 // Start import from Rif
                 RifImport.RunRifImport(smSession, smRecList);
@@ -98,7 +98,7 @@ namespace TALTALIA
         /// 
         public void ImportFromExcel(SmApplic.SmSession Session, SmRecList.SmRecordList FirstRecList)
         {
-            SetTreadLanguageromSmSession(Session);
+            SetThreadLanguageFromSmSession(Session);
 
             // let's take first element of record list
             // it's supposed to be the root directory
@@ -106,10 +106,10 @@ namespace TALTALIA
             {
                 // Only the first selected record is used as the import root. Any other records in
                 // the selection are ignored.
-                SmRecList.SmRecord selectededRecord = FirstRecList.GetRecord(0);
+                SmRecList.SmRecord selectedRecord = FirstRecList.GetRecord(0);
 
                 ProgressBarForm progress = new ProgressBarForm();
-                progress.ImportWork(Session, selectededRecord);
+                progress.ImportWork(Session, selectedRecord);
             }
         }
 
@@ -123,7 +123,7 @@ namespace TALTALIA
         /// 
         public void ExportToExcel(SmApplic.SmSession Session, SmRecList.SmRecordList FirstRecList)
         {
-            SetTreadLanguageromSmSession(Session);
+            SetThreadLanguageFromSmSession(Session);
 
             // let's take first element of record list
             // it's supposed to be the root directory
@@ -143,12 +143,12 @@ namespace TALTALIA
         {
             // Unlike the RIF import, this export has no catch here, so any exception goes back to
             // the calling client.
-            SetTreadLanguageromSmSession(smSession);
+            SetThreadLanguageFromSmSession(smSession);
             ExportDerivMatrix.ExportToExcel(smSession, smRecList);
         }
 
         // Set the language treads according to the user's SmarTeam default language
-        protected void SetTreadLanguageromSmSession(SmApplic.SmSession ClientSmSession)
+        protected void SetThreadLanguageFromSmSession(SmApplic.SmSession ClientSmSession)
         {
             try
             {
