@@ -57,7 +57,7 @@ namespace TALTALIA
                     // to close; the loop ends when the count reaches zero.
                     while (appExcelEngine.Workbooks.Count > 0)
                     {
-                        Workbook wbFirst = (Workbook)appExcelEngine.Workbooks[1];
+                        Workbook wbFirst = appExcelEngine.Workbooks[1];
                         wbFirst.Close(false, Missing.Value, Missing.Value);
                     }
                 }

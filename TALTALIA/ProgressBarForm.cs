@@ -321,7 +321,7 @@ namespace TALTALIA {
                         // "show the form" and anything else as one step. For example, Maximum 10
                         // with iSmartTeamRows 2 gives floor((10 - 3) / 10 * 100) = 70, while
                         // Maximum 3 gives 0, so that object does not step the bar.
-                        iprog = (int)(Math.Floor((decimal)((decimal)(progressBar1.Maximum) - (iSmartTeamRows + 1)) / (decimal)(progressBar1.Maximum) * 100));
+                        iprog = (int)(Math.Floor(((decimal)(progressBar1.Maximum) - (iSmartTeamRows + 1)) / (decimal)(progressBar1.Maximum) * 100));
                         // Clone, then Retrieve, so the attribute data is loaded before it is read.
                         myObject = oMyObjects[selected].Clone();
                         myObject.Retrieve();
@@ -618,7 +618,7 @@ namespace TALTALIA {
                                 // example, 50 rows and 2 files give floor(48 / 50 * 100) = 96.
                                 // When the row count equals the file count the result is 0, and
                                 // the form is re-shown instead of stepped.
-                                iprog = (int)(Math.Floor((decimal)((decimal)(progressBar1.Maximum) - iFileCount) / (decimal)(progressBar1.Maximum) * 100));
+                                iprog = (int)(Math.Floor(((decimal)(progressBar1.Maximum) - iFileCount) / (decimal)(progressBar1.Maximum) * 100));
                                 myFirstObject = tSMT.CreateNewSmObject(iClassId);
                                 bEntryCreated = false;
                                

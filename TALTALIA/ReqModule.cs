@@ -70,11 +70,11 @@ namespace TALTALIA
             {
                 // When TDM_ID reads empty the attribute is refreshed once and read again, so it
                 // may still come back empty.
-                string reqModID = ((object)_innerSmObject.Data.get_Value("TDM_ID")).ToString();
+                string reqModID = _innerSmObject.Data.get_Value("TDM_ID").ToString();
                 if (string.IsNullOrEmpty(reqModID))
                 {
                     ToolBox.RefreshObjectAttributes(_smSession, ref _innerSmObject, "TDM_ID");
-                    reqModID = ((object)_innerSmObject.Data.get_Value("TDM_ID")).ToString();
+                    reqModID = _innerSmObject.Data.get_Value("TDM_ID").ToString();
                 }
                 return reqModID;
             }
@@ -88,11 +88,11 @@ namespace TALTALIA
             get
             {
                 // Same single refresh-and-reread for the description when it reads empty.
-                string reqModName = ((object)_innerSmObject.Data.get_Value("TDM_DESCRIPTION")).ToString();
+                string reqModName = _innerSmObject.Data.get_Value("TDM_DESCRIPTION").ToString();
                 if (string.IsNullOrEmpty(reqModName))
                 {
                     ToolBox.RefreshObjectAttributes(_smSession, ref _innerSmObject, "TDM_DESCRIPTION");
-                    reqModName = ((object)_innerSmObject.Data.get_Value("TDM_DESCRIPTION")).ToString();
+                    reqModName = _innerSmObject.Data.get_Value("TDM_DESCRIPTION").ToString();
                 }
                 return reqModName;
             }

@@ -137,11 +137,11 @@ namespace TALTALIA.Objects
             ToolBox.RefreshObjectAttributes(smObject.ObjectStore.Session, ref smObject, "TDM_ID;TDM_DESCRIPTION;CSE_RIF_PRIMARY_KEY");
 
             //Attributes
-            p_ReqID = ((SmRecord)smObject.Data).get_ValueAsString("TDM_ID");
-            p_CseRifPrimaryKey = ((SmRecord)smObject.Data).get_ValueAsString("CSE_RIF_PRIMARY_KEY");
+            p_ReqID = smObject.Data.get_ValueAsString("TDM_ID");
+            p_CseRifPrimaryKey = smObject.Data.get_ValueAsString("CSE_RIF_PRIMARY_KEY");
 
             // Alternate Attributes
-            ReqName = ((SmRecord)smObject.Data).get_ValueAsString("TDM_DESCRIPTION");
+            ReqName = smObject.Data.get_ValueAsString("TDM_DESCRIPTION");
 
         }
 
@@ -270,7 +270,7 @@ namespace TALTALIA.Objects
                 return -1;
             }
 
-            int intState = ((SmRecord)smObject.Data).get_ValueAsInteger("STATE");
+            int intState = smObject.Data.get_ValueAsInteger("STATE");
             return intState;
         }
 
@@ -302,9 +302,9 @@ namespace TALTALIA.Objects
             LinkedAsChild = false;
 
             //Query on selected Class
-            queryDefinition.Roles.Add((short)ParentObject.ClassId, "F");
-            queryDefinition.Roles.Add((short)ParentObject.SmClass.DefaultHierachicalClassId, "L");
-            queryDefinition.Roles.Add((short)ParentObject.SmClass.SuperClassId, "S");
+            queryDefinition.Roles.Add(ParentObject.ClassId, "F");
+            queryDefinition.Roles.Add(ParentObject.SmClass.DefaultHierachicalClassId, "L");
+            queryDefinition.Roles.Add(ParentObject.SmClass.SuperClassId, "S");
 
             //Select attribute to retrieve from the database (for each role)
             queryDefinition.Select.Add("STATE", "S", true);
@@ -334,7 +334,7 @@ namespace TALTALIA.Objects
             smQuery = smSession.ObjectStore.NewQuery();
             queryDefinition = smQuery.QueryDefinition;
             queryDefinition.CaseSensitive = true;
-            queryDefinition.Roles.Add((short)ToolBox.ClassIDFromClassName(smSession, "Requirements"), "F");
+            queryDefinition.Roles.Add(ToolBox.ClassIDFromClassName(smSession, "Requirements"), "F");
             queryDefinition.Select.Add("STATE", "F", true);
             queryDefinition.Select.Add("CLASS_ID", "F", true);
             queryDefinition.Select.Add("OBJECT_ID", "F", true);
@@ -368,7 +368,7 @@ namespace TALTALIA.Objects
 
             queryDefinition.CaseSensitive = true;
 
-            queryDefinition.Roles.Add((short)ToolBox.ClassIDFromClassName(smSession, "Requirements"), "F");
+            queryDefinition.Roles.Add(ToolBox.ClassIDFromClassName(smSession, "Requirements"), "F");
             queryDefinition.Select.Add("STATE", "F", true);
             queryDefinition.Select.Add("CLASS_ID", "F", true);
             queryDefinition.Select.Add("OBJECT_ID", "F", true);
