@@ -260,7 +260,7 @@ namespace TALTALIA
 
 
             //Build children requirement Tree
-            if ((this.Depth + 1) < 5)
+            if ((this.Depth + 1) < ExportDerivMatrix.DM_MAX_DEPTH)
             {
                 foreach (Requirement chldReq in ChildrenRequirements)
                 {
