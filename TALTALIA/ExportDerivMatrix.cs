@@ -323,8 +323,7 @@ namespace TALTALIA
         public static string GetExcelTemplatePath(SmSession smSession)
         {
             // The template is looked up under the session home directory in initfile/ZENMEZO.
-            string excelTmplFolder = Path.Combine(smSession.Config.HomeDirectory, @"initfile/ZENMEZO/" + DM_EXCEL_TEMPLATEFILENAME);
-            return excelTmplFolder;
+            return Path.Combine(smSession.Config.HomeDirectory, @"initfile/ZENMEZO/" + DM_EXCEL_TEMPLATEFILENAME);
 
         }
 

@@ -235,8 +235,7 @@ namespace TALTALIA {
             System.Threading.Thread.CurrentThread.CurrentCulture = CultureInfo.CreateSpecificCulture("en-US");
             // Extract the argument.
 
-            ProgressBarForm.MySmarteamParameters SmarteamParameters = new ProgressBarForm.MySmarteamParameters();
-            SmarteamParameters = e.Argument as ProgressBarForm.MySmarteamParameters;
+            ProgressBarForm.MySmarteamParameters SmarteamParameters = e.Argument as ProgressBarForm.MySmarteamParameters;
 
             SmApplic.SmSession Session = SmarteamParameters.mySession;
             SmRecList.SmRecordList FirstRecList = SmarteamParameters.myRecordList;
@@ -509,8 +508,7 @@ namespace TALTALIA {
         public void ImportWork(SmApplic.SmSession Session, SmRecList.SmRecord FirstRec)
         {
             ProgressBarForm.MySmarteamParameters SmarteamParameters = new ProgressBarForm.MySmarteamParameters();
-            string[] sFileNames;
-            sFileNames = ToolBox.OpenFileDialog("Excel file to import", "Excel files (*.xls;*.xlsx)|*.xls;*.xlsx", true);
+            string[] sFileNames = ToolBox.OpenFileDialog("Excel file to import", "Excel files (*.xls;*.xlsx)|*.xls;*.xlsx", true);
             SmarteamParameters.mySession = Session;
             SmarteamParameters.myRecord = FirstRec;
             SmarteamParameters.myFilesPath = sFileNames;
@@ -525,8 +523,7 @@ namespace TALTALIA {
             BackgroundWorker bw = sender as BackgroundWorker;
             System.Threading.Thread.CurrentThread.CurrentCulture = CultureInfo.CreateSpecificCulture("en-US");
             // Extract the argument.
-            ProgressBarForm.MySmarteamParameters SmarteamParameters = new ProgressBarForm.MySmarteamParameters();
-            SmarteamParameters = e.Argument as ProgressBarForm.MySmarteamParameters;
+            ProgressBarForm.MySmarteamParameters SmarteamParameters = e.Argument as ProgressBarForm.MySmarteamParameters;
 
             SmApplic.SmSession Session = SmarteamParameters.mySession;
             SmRecList.SmRecord FirstRec = SmarteamParameters.myRecord;
@@ -544,7 +541,6 @@ namespace TALTALIA {
             int iExcelIndex = 0;
             bool bEntryCreated = false;
             Int16 iClassId = 0;
-            string oFilePath = "";
             string sExcelAttribute = "";
             string sCellValue = "";
 

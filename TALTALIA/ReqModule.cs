@@ -34,8 +34,7 @@ namespace TALTALIA
         {
             get
             {
-                string className = ToolBox.ClassNameFromClassID(_smSession, ClassID);
-                return className;
+                return ToolBox.ClassNameFromClassID(_smSession, ClassID);
             }
         }
 
@@ -44,8 +43,7 @@ namespace TALTALIA
             get
             {
                 // Assumes a wrapped object; unlike UniqueID, this throws when it is null.
-                short classId = _innerSmObject.ClassId;
-                return classId;
+                return _innerSmObject.ClassId;
             }
         }
 

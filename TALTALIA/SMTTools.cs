@@ -289,8 +289,7 @@ namespace TALTALIA
 
         public ISmObject GetObjectFromRecord(SmRecord oRecord, bool bDisconnect)
         {
-            ISmObject oMyObject = SmtSession.ObjectStore.ObjectFromData(oRecord, bDisconnect);
-            return oMyObject;
+            return SmtSession.ObjectStore.ObjectFromData(oRecord, bDisconnect);
         }
 
         /// <summary>

@@ -420,24 +420,19 @@ namespace TALTALIA
         {
             // Object IDs are unique only within a class, so the class ID comes first. For example,
             // class 12 and object 345 give "12;345".
-            string uniqueID = smObject.ClassId + ";" + smObject.ObjectId;
-            return uniqueID;
+            return smObject.ClassId + ";" + smObject.ObjectId;
         }
 
 
         public static string ConvertRTFToMSXHTML(string rtfString)
         {
-            string temp 
-                = (new CSE_RM.clsCommonXHTMLConversionsClass()).EncodeRTF2ContentData(rtfString);
-            return temp;
+            return new CSE_RM.clsCommonXHTMLConversionsClass().EncodeRTF2ContentData(rtfString);
         }
 
 
         public static string ConvertMSXHTMLToRTF(string msString, string tmpDir)
         {
-            string temp
-                = (new CSE_RM.clsCommonXHTMLConversionsClass()).DecodeContentData(msString, tmpDir);
-            return temp;
+            return new CSE_RM.clsCommonXHTMLConversionsClass().DecodeContentData(msString, tmpDir);
         }
 
 

@@ -255,7 +255,6 @@ namespace TALTALIA.Controls
                 new List<string>();
             foreach (ISmObject targetChild in targetChildren)
             {
-                string TargetId = targetChild.Data.get_ValueAsString("TDM_ID");
                 string requirementPrimaryKey =
                     targetChild.Data.get_ValueAsString("CSE_RIF_PRIMARY_KEY");
                 foreach (DetachedReqObject childReq in rifChildren)
@@ -308,7 +307,6 @@ namespace TALTALIA.Controls
             }
             foreach (ISmObject targetChild in targetChildren)
             {
-                string TargetId = targetChild.Data.get_ValueAsString("TDM_ID");
                 string requirementPrimaryKey =
                     targetChild.Data.get_ValueAsString("CSE_RIF_PRIMARY_KEY");
                 if (!syncedPrimaryKeys.Contains(requirementPrimaryKey))
@@ -376,8 +374,6 @@ namespace TALTALIA.Controls
                                 smSession,
                                 ref targetItem,
                                 "TDM_ID;TDM_DESCRIPTION;CSE_RIF_PRIMARY_KEY");
-                            string primaryKey =
-                                targetItem.Data.get_ValueAsString("CSE_RIF_PRIMARY_KEY");
                             ISmObject lastRevision =
                                 ToolBox.LastRevisionObjectFromObject(
                                     smSession,
@@ -397,7 +393,6 @@ namespace TALTALIA.Controls
                     new List<string>();
                 foreach (ISmObject targetItem in logicalTargetSmObjects)
                 {
-                    string TargetId = targetItem.Data.get_ValueAsString("TDM_ID");
                     string primaryKey =
                         targetItem.Data.get_ValueAsString("CSE_RIF_PRIMARY_KEY");
                     foreach (DetachedReqObject rifLogicalTarget in rifLogicalTargets)
@@ -436,7 +431,6 @@ namespace TALTALIA.Controls
                 }
                 foreach (ISmObject targetItem in logicalTargetSmObjects)
                 {
-                    string TargetId = targetItem.Data.get_ValueAsString("TDM_ID");
                     string primaryKey =
                         targetItem.Data.get_ValueAsString("CSE_RIF_PRIMARY_KEY");
                     if (!syncedIds.Contains(primaryKey))

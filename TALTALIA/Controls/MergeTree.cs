@@ -52,8 +52,7 @@ namespace TALTALIA.Controls {
             //2) create the icons
             do {
                 PictureBox newPicBox = new PictureBox();
-                PossibleChoice newPicBoxChoice;
-                newPicBoxChoice = ((MergeObject)node.Tag).MergeChoice;
+                PossibleChoice newPicBoxChoice = ((MergeObject)node.Tag).MergeChoice;
                 // A single available choice leaves nothing to step to, so the box is disabled.
                 if (  ((MergeObject)node.Tag).AvailableChoices.Count == 1 ){
                     newPicBox.Enabled = false;
@@ -145,8 +144,7 @@ namespace TALTALIA.Controls {
         void overwriteToolStripMenuItem_Click(object sender, EventArgs e) {
             ToolStripMenuItem senderItem = (ToolStripMenuItem)sender;
             ContextMenuStrip menu = (ContextMenuStrip)senderItem.Owner;
-            PossibleChoice chosenChoice = PossibleChoice.KeepUnchanged;
-            chosenChoice = (PossibleChoice)senderItem.Tag;
+            PossibleChoice chosenChoice = (PossibleChoice)senderItem.Tag;
             PictureBox pictureBox = (PictureBox)menu.SourceControl;
             TreeNode node = (TreeNode)pictureBox.Tag;
             MergeObject mergeObject = (MergeObject)node.Tag;

@@ -270,8 +270,7 @@ namespace TALTALIA.Objects
                 return -1;
             }
 
-            int intState = smObject.Data.get_ValueAsInteger("STATE");
-            return intState;
+            return smObject.Data.get_ValueAsInteger("STATE");
         }
 
 
