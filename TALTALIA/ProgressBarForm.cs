@@ -245,14 +245,14 @@ namespace TALTALIA {
 
             //Excel Factor Create Workbook
             int iprog = 0;
-            int sWorkSheetIndex = 1;
+            int iWorkSheetIndex = 1;
             int iSmartTeamRows = 2;
             int iExcelRow = 0;
             // This is never changed, so exported headers always use internal attribute names,
             // which the import can take without a lookup.
             Boolean bInternalName = true;
           
-            string sWorkBookPath = "";
+            string sAttributeName = "";
             string sCellValue = "";
             string sCurrentWorkBook = "";
             string sContentDirectory = "";
@@ -328,19 +328,19 @@ namespace TALTALIA {
                         if (IsLeaf(Session, myObject) == true)
                         {
                             // Create Excel worksheets...
-                            sWorkSheetIndex = CreateExcelWorkSheet(sCurrentWorkBook, myObject.SmClass, fExcel, bInternalName);
-                            if (sWorkSheetIndex == -1) { throw new System.Exception("Worksheet creation/find failed"); }
+                            iWorkSheetIndex = CreateExcelWorkSheet(sCurrentWorkBook, myObject.SmClass, fExcel, bInternalName);
+                            if (iWorkSheetIndex == -1) { throw new System.Exception("Worksheet creation/find failed"); }
                             // This is the next free row after the used range. With only the header
                             // present it is row 2, and column 1 then gets the number 1.
-                            iSmartTeamRows = fExcel.UsedRowsCount(sCurrentWorkBook, sWorkSheetIndex) + 1;
+                            iSmartTeamRows = fExcel.UsedRowsCount(sCurrentWorkBook, iWorkSheetIndex) + 1;
                             for (int selectedAttribute = 0; selectedAttribute < myObject.SmClass.Attributes.Count; selectedAttribute++)
                             {
                                 sCellValue = "";
                                 if (myObject.SmClass.Attributes.ItemByIndex(selectedAttribute) != null)
                                 {
-                                    // Despite its name, this holds the attribute's internal name,
+                                    // This holds the attribute's internal name,
                                     // which is used as the data key and compared below.
-                                    sWorkBookPath = myObject.SmClass.Attributes.ItemByIndex(selectedAttribute).Name.ToString();
+                                    sAttributeName = myObject.SmClass.Attributes.ItemByIndex(selectedAttribute).Name.ToString();
 
                                     if (myObject.SmClass.Attributes.ItemByIndex(selectedAttribute).AttributeType == SmDataTypesEnum.smDTObject)
                                     {
@@ -350,21 +350,21 @@ namespace TALTALIA {
                                     {
                                         if (bInternalName)
                                         {
-                                            sCellValue = myObject.Data.get_ValueAsString(sWorkBookPath);
+                                            sCellValue = myObject.Data.get_ValueAsString(sAttributeName);
                                         }
                                         else
                                         {
-                                            sCellValue = myObject.Data.get_ValueAsString(sWorkBookPath);
+                                            sCellValue = myObject.Data.get_ValueAsString(sAttributeName);
                                         }
                                     }
                                     iExcelRow = iSmartTeamRows - 1;
-                                    fExcel.WriteCell(sCurrentWorkBook, sWorkSheetIndex, iSmartTeamRows, 1, iExcelRow.ToString());
+                                    fExcel.WriteCell(sCurrentWorkBook, iWorkSheetIndex, iSmartTeamRows, 1, iExcelRow.ToString());
                                     // The rich-text content is decoded and written to its own
                                     // folder, named <ClassId>_<ObjectId>, under the timestamp
                                     // folder. The file name RTF_CONTENT_SRC.rtf is the same for
                                     // every object, so each object needs that separate folder. The
                                     // cell gets a hyperlink to the file instead of the text.
-                                    if (sWorkBookPath == "TDMX_REQUIREMENT")
+                                    if (sAttributeName == "TDMX_REQUIREMENT")
                                     {
                                         sContentDirectory = Path.Combine(sSavePath, myObject.ClassId.ToString() + "_" + myObject.ObjectId.ToString());
                                         System.IO.Directory.CreateDirectory(sContentDirectory);
@@ -378,7 +378,7 @@ namespace TALTALIA {
 
                                         if (File.Exists(sContentFilePath))
                                         {
-                                            fExcel.WriteHyperLink(sCurrentWorkBook, sWorkSheetIndex, iSmartTeamRows, selectedAttribute + 3, "RTF_CONTENT_SRC.rtf", sContentFilePath);
+                                            fExcel.WriteHyperLink(sCurrentWorkBook, iWorkSheetIndex, iSmartTeamRows, selectedAttribute + 3, "RTF_CONTENT_SRC.rtf", sContentFilePath);
                                         }
                                         else
                                         {
@@ -388,14 +388,14 @@ namespace TALTALIA {
                                     }
                                     else
                                     {
-                                        fExcel.WriteCell(sCurrentWorkBook, sWorkSheetIndex, iSmartTeamRows, selectedAttribute + 3, sCellValue);
+                                        fExcel.WriteCell(sCurrentWorkBook, iWorkSheetIndex, iSmartTeamRows, selectedAttribute + 3, sCellValue);
                                     }
 
                                     // The description is also copied into column 2. The import
                                     // maps column 2 to TDM_DESCRIPTION, so the round trip depends
                                     // on this copy.
-                                    if (sWorkBookPath == "TDM_DESCRIPTION") {
-                                        fExcel.WriteCell(sCurrentWorkBook, sWorkSheetIndex, iSmartTeamRows, 2, sCellValue);
+                                    if (sAttributeName == "TDM_DESCRIPTION") {
+                                        fExcel.WriteCell(sCurrentWorkBook, iWorkSheetIndex, iSmartTeamRows, 2, sCellValue);
                                     }
                                 }
                             }
@@ -533,7 +533,7 @@ namespace TALTALIA {
 
 
             int iprog = 0;
-            int sWorkSheetIndex = 1;
+            int iWorkSheetIndex = 1;
             int iSmartTeamRows = 0;
             int iColumnCount = 0;
             int iRowCount = 0;
@@ -548,7 +548,7 @@ namespace TALTALIA {
             {
                 // The returned names address each open workbook by position, so the array needs at
                 // least as many entries as GetCountWorkbooks returns.
-                string[] otheFilesPath = fExcel.OpenWorkbook(SmarteamParameters.myFilesPath);
+                string[] sWorkbookNames = fExcel.OpenWorkbook(SmarteamParameters.myFilesPath);
                 iFileCount = fExcel.GetCountWorkbooks();
                 bw.ReportProgress(0);
                 // If no workbook is open, the worker reports cancellation, so the user sees
@@ -582,16 +582,16 @@ namespace TALTALIA {
                     {
                         iExcelIndex++;
                         UpdateProgressbarTitleSafe("CSE is Working, please wait... Workbook " + iExcelIndex.ToString() + "/" + iFileCount.ToString());
-                        sWorkSheetIndex = 1;
-                        for (; sWorkSheetIndex <= fExcel.GetCountWorksheets(otheFilesPath[f]); sWorkSheetIndex++)
+                        iWorkSheetIndex = 1;
+                        for (; iWorkSheetIndex <= fExcel.GetCountWorksheets(sWorkbookNames[f]); iWorkSheetIndex++)
                         {
-                            UpdateProgressbarTitleSafe("CSE is Working, please wait... Workbook " + iExcelIndex.ToString() + "/" + iFileCount.ToString() + " WS " + sWorkSheetIndex + "/" +  + fExcel.GetCountWorksheets(otheFilesPath[f]));
+                            UpdateProgressbarTitleSafe("CSE is Working, please wait... Workbook " + iExcelIndex.ToString() + "/" + iFileCount.ToString() + " WS " + iWorkSheetIndex + "/" +  + fExcel.GetCountWorksheets(sWorkbookNames[f]));
                             // Check if attributes are internal values 
                             tSMT.INTERNAL_NAME = true;
                             // This must match the header text that CreateExcelWorkSheet writes in
                             // row 1, column 2. Any other value makes the column headers be
                             // resolved as external names.
-                            if (fExcel.ReadCell(otheFilesPath[f], sWorkSheetIndex, 1, 2) != "Internal Name")
+                            if (fExcel.ReadCell(sWorkbookNames[f], iWorkSheetIndex, 1, 2) != "Internal Name")
                             {
                                 tSMT.INTERNAL_NAME = false;
                             }
@@ -599,8 +599,8 @@ namespace TALTALIA {
                             // Every row of every sheet becomes a TN_PRIMARY_REQUIREMENT, whatever
                             // the sheet is named.
                             iClassId = Session.MetaInfo.get_SmClassByTableName("TN_PRIMARY_REQUIREMENT").ClassId;
-                            iColumnCount = fExcel.GetColumnCount(otheFilesPath[f], sWorkSheetIndex);
-                            iRowCount = fExcel.UsedRowsCount(otheFilesPath[f], sWorkSheetIndex);
+                            iColumnCount = fExcel.GetColumnCount(sWorkbookNames[f], iWorkSheetIndex);
+                            iRowCount = fExcel.UsedRowsCount(sWorkbookNames[f], iWorkSheetIndex);
                             UpdateProgressbarMaximumSafe(iRowCount);
 
                             // Row 1 is the header. Column 1 holds the export's row number and is
@@ -620,7 +620,7 @@ namespace TALTALIA {
                                
                                 for (int c = 2; c <= iColumnCount; c++)
                                 {
-                                    sExcelAttribute = fExcel.ReadCell(otheFilesPath[f], sWorkSheetIndex, 1, c);
+                                    sExcelAttribute = fExcel.ReadCell(sWorkbookNames[f], iWorkSheetIndex, 1, c);
                                     if (tSMT.INTERNAL_NAME == false)
                                     {
                                         sExcelAttribute = tSMT.GetInternalColumnName("TN_PRIMARY_REQUIREMENT", sExcelAttribute);
@@ -630,7 +630,7 @@ namespace TALTALIA {
                                     // columns is therefore inserted, even a blank one.
                                     if (c == 2)
                                     {
-                                        sCellValue = fExcel.ReadCell(otheFilesPath[f], sWorkSheetIndex, r, c);
+                                        sCellValue = fExcel.ReadCell(sWorkbookNames[f], iWorkSheetIndex, r, c);
                                         tSMT.FillSmObject(myFirstObject, "TDM_DESCRIPTION", sCellValue);
                                         bEntryCreated = true;
                                     }
@@ -641,7 +641,7 @@ namespace TALTALIA {
                                     if (tSMT.ColumnExistsInTable("TN_PRIMARY_REQUIREMENT", sExcelAttribute) &&
                                         !tSMT.ColumnIsPrimary("TN_PRIMARY_REQUIREMENT", sExcelAttribute))
                                     {
-                                        sCellValue = fExcel.ReadCell(otheFilesPath[f], sWorkSheetIndex, r, c);
+                                        sCellValue = fExcel.ReadCell(sWorkbookNames[f], iWorkSheetIndex, r, c);
                                         tSMT.FillSmObject(myFirstObject, sExcelAttribute, sCellValue);
                                          bEntryCreated = true;
                                     }
@@ -683,7 +683,7 @@ namespace TALTALIA {
                         }
                         // A workbook is closed only after all its sheets are read. On
                         // cancellation, CloseExcel is used instead.
-                        fExcel.CloseWorkbook(otheFilesPath[f]);
+                        fExcel.CloseWorkbook(sWorkbookNames[f]);
                     }
                 }
                 else
