@@ -48,7 +48,7 @@ namespace TALTALIA
             tnTdmCaptureModule = SmtSession.MetaInfo.get_SmClassByTableName("TN_CAPTURE_MODULE");
 
             short ClassId_TN_LINK_00055 = tnTnLink.ClassId;
-            short ClassId_TDM_TABLE_REQUIREMENT = tnTdmCaptureModule.ClassId;
+            short ClassId_TN_CAPTURE_MODULE = tnTdmCaptureModule.ClassId;
 
             int iFoundObjectId = 0;
 
@@ -56,7 +56,7 @@ namespace TALTALIA
             QD = Q.QueryDefinition;
 
             //Define visible tables
-            QD.Roles.Add(ClassId_TDM_TABLE_REQUIREMENT, "F");
+            QD.Roles.Add(ClassId_TN_CAPTURE_MODULE, "F");
             // The role aliases F, L and S are the prefixes used in the select, where and result
             // column names below, so they must stay in step.
             QD.Roles.Add(ClassId_TN_LINK_00055, "L");
@@ -78,7 +78,7 @@ namespace TALTALIA
                 // The record value is read by its alias-qualified name F.OBJECT_ID, which matches
                 // the first Select entry.
                 iFoundObjectId = Q.QueryResult.GetRecord(0).get_ValueAsInteger("F.OBJECT_ID");
-                oCaptureModuleFound = SmtSession.ObjectStore.RetrieveObject(ClassId_TDM_TABLE_REQUIREMENT, iFoundObjectId);
+                oCaptureModuleFound = SmtSession.ObjectStore.RetrieveObject(ClassId_TN_CAPTURE_MODULE, iFoundObjectId);
                 return true;
             }
             else

@@ -101,8 +101,8 @@ namespace TALTALIA.Controls {
                 }
                 // Steps to the next allowed choice and wraps at the end. With three choices, index
                 // 2 gives (2+1) % 3 = 0, back to the first.
-                int incrementOne = (mergeChoiceIndex+1) % mergeObject.AvailableChoices.Count;
-                mergeObject.MergeChoice = mergeObject.AvailableChoices[incrementOne];
+                int nextChoiceIndex = (mergeChoiceIndex+1) % mergeObject.AvailableChoices.Count;
+                mergeObject.MergeChoice = mergeObject.AvailableChoices[nextChoiceIndex];
                 pictureBox.Image = Choices[mergeObject.MergeChoice];
            }
         }
@@ -137,11 +137,11 @@ namespace TALTALIA.Controls {
                 ToolStripMenuItem ctm = new ToolStripMenuItem(choiceText, Choices[pc]);
                 // The click handler reads the chosen action from this tag.
                 ctm.Tag = pc;
-                ctm.Click += new EventHandler(overwriteToolStripMenuItem_Click);
+                ctm.Click += new EventHandler(choiceMenuItem_Click);
                 menuSender.Items.Add(ctm);
             }
         }
-        void overwriteToolStripMenuItem_Click(object sender, EventArgs e) {
+        void choiceMenuItem_Click(object sender, EventArgs e) {
             ToolStripMenuItem senderItem = (ToolStripMenuItem)sender;
             ContextMenuStrip menu = (ContextMenuStrip)senderItem.Owner;
             PossibleChoice chosenChoice = (PossibleChoice)senderItem.Tag;
