@@ -78,10 +78,10 @@ namespace TALTALIA
         /// The argument is a workbook name used as the collection key, not a number; an unknown
         /// name makes Excel throw.
         /// </summary>
-        public void CloseWorkbook(string sWorkBookIndex)
+        public void CloseWorkbook(string sWorkBookName)
         {
             // close by index
-            cMyWorkbooks[sWorkBookIndex].Close(false, Missing.Value, Missing.Value);
+            cMyWorkbooks[sWorkBookName].Close(false, Missing.Value, Missing.Value);
         }
 
         // create a new workbook containing an empty worksheet
@@ -112,11 +112,11 @@ namespace TALTALIA
         /// sheet, it is renamed, so a fresh workbook gets its first named sheet at index 1 and no
         /// leftover blank sheet.
         /// </summary>
-        public int CreateWorksheet(string sWorkBookIndex, string sWorksheetName)
+        public int CreateWorksheet(string sWorkBookName, string sWorksheetName)
         {
             int iWSIndexFound = 1;
             // Locate the working workbook
-            Workbook wbWorkbook = cMyWorkbooks[sWorkBookIndex];
+            Workbook wbWorkbook = cMyWorkbooks[sWorkBookName];
             // Taken before the add, so new sheets always go after the current last sheet and the
             // order follows the call order.
             Worksheet wsLastWorksheet = wbWorkbook.Worksheets[wbWorkbook.Worksheets.Count] as Worksheet;
@@ -155,14 +155,14 @@ namespace TALTALIA
         /// 1 is never tested. Example: headers in A1..D1 give a first empty cell at column 5, which
         /// returns 4.
         /// </summary>
-        public int GetColumnCount(string sWorkBookIndex, int iWorkSheetIndex)
+        public int GetColumnCount(string sWorkBookName, int iWorkSheetIndex)
         {
             Worksheet selectedSheet;
             int xlColumCount = 0;
             try
             {
                 // Locate the working workbok
-                selectedSheet = cMyWorkbooks[sWorkBookIndex].Worksheets[iWorkSheetIndex] as Worksheet;
+                selectedSheet = cMyWorkbooks[sWorkBookName].Worksheets[iWorkSheetIndex] as Worksheet;
 
                 for (xlColumCount = 2; xlColumCount < selectedSheet.Columns.Count; xlColumCount++)
                 {
@@ -188,23 +188,23 @@ namespace TALTALIA
             return cMyWorkbooks.Count;
         }
 
-        public int GetCountWorksheets(string sWorkBookIndex)
+        public int GetCountWorksheets(string sWorkBookName)
         {
-            return cMyWorkbooks[sWorkBookIndex].Worksheets.Count;
+            return cMyWorkbooks[sWorkBookName].Worksheets.Count;
         }
 
         /// <summary>
         /// Returns 1 when no sheet has the name, the same as a match on the first sheet, so call
         /// WorksheetExists first if the two cases must differ.
         /// </summary>
-        public int GetWorkSheetIndexByName(string sWorkBookIndex, string sWorksheetName)
+        public int GetWorkSheetIndexByName(string sWorkBookName, string sWorksheetName)
         {
             int iWSIndexFound = 1;
             Worksheet wsMyWorksheet;
-            for (int i = 1; i <= cMyWorkbooks[sWorkBookIndex].Worksheets.Count; i++)
+            for (int i = 1; i <= cMyWorkbooks[sWorkBookName].Worksheets.Count; i++)
             {
                 // Locate the working workbok
-                wsMyWorksheet = cMyWorkbooks[sWorkBookIndex].Worksheets[i] as Worksheet;
+                wsMyWorksheet = cMyWorkbooks[sWorkBookName].Worksheets[i] as Worksheet;
                 if (wsMyWorksheet.Name == sWorksheetName)
                 {
                     iWSIndexFound = wsMyWorksheet.Index;
@@ -226,7 +226,7 @@ namespace TALTALIA
                 string[] sWorkbookFullPath = ToolBox.OpenFileDialog("Excel file to import", "Excel files (*.xls;*.xlsx)|*.xls;*.xlsx", true);
                 // If the dialog yields an empty array, the result is empty and no workbook is
                 // opened.
-                string[] wbWorkbooksIndex = new string[sWorkbookFullPath.GetLength(0)];
+                string[] sWorkbookNames = new string[sWorkbookFullPath.GetLength(0)];
 
                 // open file(s)
                 for (iCount = 0; iCount < sWorkbookFullPath.GetLength(0); iCount++)
@@ -235,10 +235,10 @@ namespace TALTALIA
                     // template, so the returned name is not always the file name.
                     Workbook wbWorkbook = cMyWorkbooks.Add(sWorkbookFullPath[iCount]);
                     // Get the index of the workbook
-                    wbWorkbooksIndex[iCount] = wbWorkbook.Name;
+                    sWorkbookNames[iCount] = wbWorkbook.Name;
                 }
             
-                return wbWorkbooksIndex;
+                return sWorkbookNames;
             }
             catch (Exception e)
             {
@@ -256,25 +256,25 @@ namespace TALTALIA
             int iCount = 0;
             try
             {
-                string[] wbWorkbooksIndex;
+                string[] sWorkbookNames;
                 if (sWorkbookFullPath.GetLength(0) > 0)
                 {
-                    wbWorkbooksIndex = new string[sWorkbookFullPath.GetLength(0)];
+                    sWorkbookNames = new string[sWorkbookFullPath.GetLength(0)];
 
                     // open each file
                     for (iCount = 0; iCount < sWorkbookFullPath.GetLength(0); iCount++)
                     {
                         Workbook wbWorkbook = cMyWorkbooks.Add(sWorkbookFullPath[iCount]);
                         // then get the index of the workbook
-                        wbWorkbooksIndex[iCount] = wbWorkbook.Name;
+                        sWorkbookNames[iCount] = wbWorkbook.Name;
                     }
                 }
                 else
                 {
                     // let's prompt for opening Excel file
-                    wbWorkbooksIndex = OpenWorkbook();
+                    sWorkbookNames = OpenWorkbook();
                 }
-                return wbWorkbooksIndex;
+                return sWorkbookNames;
             }
             catch (Exception e)
             {
@@ -283,9 +283,9 @@ namespace TALTALIA
             }
         }
 
-        public string ReadCell(string sWorkBookIndex, int iWorkSheetIndex, int iRowIndex, int iColumnIndex)
+        public string ReadCell(string sWorkBookName, int iWorkSheetIndex, int iRowIndex, int iColumnIndex)
         {
-            Worksheet wsWorkingSheet = cMyWorkbooks[sWorkBookIndex].Worksheets[iWorkSheetIndex] as Worksheet;
+            Worksheet wsWorkingSheet = cMyWorkbooks[sWorkBookName].Worksheets[iWorkSheetIndex] as Worksheet;
             Range rgWorkingRange = wsWorkingSheet.Cells[iRowIndex, iColumnIndex] as Range;
 
             // Value2 gives the raw cell value: dates come back as serial numbers and numbers use
@@ -341,13 +341,13 @@ namespace TALTALIA
         /// empty cell. Example: values in A1..A5 find an empty A6 and return 5, so the header row
         /// is included. If no blank is found before the last row, the result is 0.
         /// </summary>
-        public int UsedRowsCount(string sWorkBookIndex, int iWorkSheetIndex)
+        public int UsedRowsCount(string sWorkBookName, int iWorkSheetIndex)
         {
             int xlRowCount = 0;
             try
             {
                 // Locate the working workbok
-                Worksheet selectedSheet = cMyWorkbooks[sWorkBookIndex].Worksheets[iWorkSheetIndex] as Worksheet;
+                Worksheet selectedSheet = cMyWorkbooks[sWorkBookName].Worksheets[iWorkSheetIndex] as Worksheet;
 
                 for (int i = 2; i < selectedSheet.Rows.Count; i++)
                 {
@@ -368,14 +368,14 @@ namespace TALTALIA
             }
         }
 
-        public bool WorksheetExists(string sWorkBookIndex, string WorksheetName)
+        public bool WorksheetExists(string sWorkBookName, string WorksheetName)
         {
             bool bWSFound = false;
             Worksheet wsMyWorksheet;
-            for (int i = 1; i <= cMyWorkbooks[sWorkBookIndex].Worksheets.Count; i++)
+            for (int i = 1; i <= cMyWorkbooks[sWorkBookName].Worksheets.Count; i++)
             {
                 // Locate the working workbok
-                wsMyWorksheet = cMyWorkbooks[sWorkBookIndex].Worksheets[i] as Worksheet;
+                wsMyWorksheet = cMyWorkbooks[sWorkBookName].Worksheets[i] as Worksheet;
                 if (wsMyWorksheet.Name == WorksheetName)
                 {
                     bWSFound = true;
@@ -385,18 +385,18 @@ namespace TALTALIA
             return bWSFound;
         }
 
-        public void WriteCell(string sWorkBookIndex, int iWorkSheetIndex, int iRowIndex, int iColumnIndex, string sValue)
+        public void WriteCell(string sWorkBookName, int iWorkSheetIndex, int iRowIndex, int iColumnIndex, string sValue)
         {
-            Worksheet wsWorkingSheet = cMyWorkbooks[sWorkBookIndex].Worksheets[iWorkSheetIndex] as Worksheet;
+            Worksheet wsWorkingSheet = cMyWorkbooks[sWorkBookName].Worksheets[iWorkSheetIndex] as Worksheet;
             Range rgWorkingRange = wsWorkingSheet.Cells[iRowIndex, iColumnIndex] as Range;
             // The value is written as text through Value2; Excel may still convert strings that
             // look like numbers or dates.
             rgWorkingRange.Value2 = sValue;
 
         }
-        public void WriteHyperLink(string sWorkBookIndex, int iWorkSheetIndex, int iRowIndex, int iColumnIndex, string sDisplayValue, string sHyperLink)
+        public void WriteHyperLink(string sWorkBookName, int iWorkSheetIndex, int iRowIndex, int iColumnIndex, string sDisplayValue, string sHyperLink)
         {
-            Worksheet wsWorkingSheet = cMyWorkbooks[sWorkBookIndex].Worksheets[iWorkSheetIndex] as Worksheet;
+            Worksheet wsWorkingSheet = cMyWorkbooks[sWorkBookName].Worksheets[iWorkSheetIndex] as Worksheet;
             Range rgWorkingRange = wsWorkingSheet.Cells[iRowIndex, iColumnIndex] as Range;
 
             // The link is anchored on the cell itself, and the display text replaces the cell
