@@ -254,10 +254,10 @@ namespace TALTALIA
         {
 
             // List of restricted attributes
-            List<string> ListeAttributRestricted = new List<string>(new string[] { "OBJECT_ID", "CLASS_ID", "STATE", "XHTML_FROM_REQUIREMENT_CONTENT", "TDM_SECURED_BY" });
+            List<string> restrictedAttributes = new List<string>(new string[] { "OBJECT_ID", "CLASS_ID", "STATE", "XHTML_FROM_REQUIREMENT_CONTENT", "TDM_SECURED_BY" });
             
             // If attribute is restricted, nothing is filled
-            if (ListeAttributRestricted.Contains(attributeName))
+            if (restrictedAttributes.Contains(attributeName))
             {
                 // System, lifecycle, security and generated-content attributes are never written
                 // from imported data. The caller can tell these were skipped because false is
@@ -328,19 +328,19 @@ namespace TALTALIA
         /// <returns></returns>
         public static string[] OpenFileDialog(string sTitle, string sFilter, bool bAllowMultiSelection)
         {
-            OpenFileDialog OBJ_OPENFILE = new OpenFileDialog();
+            OpenFileDialog dialog = new OpenFileDialog();
 
-            OBJ_OPENFILE.Title = sTitle;
-            OBJ_OPENFILE.Filter = sFilter;
-            OBJ_OPENFILE.Multiselect = bAllowMultiSelection;
+            dialog.Title = sTitle;
+            dialog.Filter = sFilter;
+            dialog.Multiselect = bAllowMultiSelection;
 
             // The dialog result is not checked. On cancel, FileName is an empty string and
             // FileNames is an empty array, so callers must handle those values.
-            OBJ_OPENFILE.ShowDialog();
+            dialog.ShowDialog();
 
             // When multi-select is off, the one file still comes back as a single-element array so
             // callers can handle both modes the same way.
-            return (bAllowMultiSelection) ? OBJ_OPENFILE.FileNames : new string[] { OBJ_OPENFILE.FileName };
+            return (bAllowMultiSelection) ? dialog.FileNames : new string[] { dialog.FileName };
         }
 
 
@@ -442,7 +442,7 @@ namespace TALTALIA
         /// </summary>
         public static int ConvertToRTF(string RawContent, ref string RtfContent, string TempPath)
         {
-            ToolBox.StringFormatEnum MyEnum;
+            ToolBox.StringFormatEnum stringFormat;
             String filename = "";
 
             int functionReturnValue = 0;
@@ -452,11 +452,11 @@ namespace TALTALIA
                 // An empty string is treated as raw text, so the format patterns never run on it.
                 if (RawContent.Length > 0)
                 {
-                    MyEnum = GetStringType(RawContent);
+                    stringFormat = GetStringType(RawContent);
                 }
                 else
                 {
-                    MyEnum = ToolBox.StringFormatEnum.StringFormat_RAW;
+                    stringFormat = ToolBox.StringFormatEnum.StringFormat_RAW;
                 }
 
                 // The temporary directory is created on demand, because it may not exist before
@@ -464,7 +464,7 @@ namespace TALTALIA
                 if (!System.IO.Directory.Exists(TempPath))
                     System.IO.Directory.CreateDirectory(TempPath);
 
-                switch (MyEnum)
+                switch (stringFormat)
                 {
                     case ToolBox.StringFormatEnum.StringFormat_XHTML:
                         // GetTempFileName already returns a full path, so Path.Combine ends up
@@ -507,29 +507,29 @@ namespace TALTALIA
             InputString = InputString.Replace("\r", "");
             InputString = InputString.Replace("\n", "");
 
-            string moto;
+            string pattern;
 
 
             // The order of the checks matters. Full HTML documents are tested first, then XHTML
             // div and image wrappers, then RTF. The loose "<...>" test has to stay last, because
             // it would also match every HTML and XHTML pattern above it.
-            moto = "^<[!]DOCTYPE HTML.+</HTML>$";  
-            if (Regex.IsMatch(InputString, moto))
+            pattern = "^<[!]DOCTYPE HTML.+</HTML>$";  
+            if (Regex.IsMatch(InputString, pattern))
             {
                 DisplayDebugMessage ("HTML");
                 return ToolBox.StringFormatEnum.StringFormat_HTML;
             }
 
-            moto = "^<HTML.+</HTML>$";           
-            if (Regex.IsMatch(InputString, moto))
+            pattern = "^<HTML.+</HTML>$";           
+            if (Regex.IsMatch(InputString, pattern))
             {
                 DisplayDebugMessage ("HTML");
                 return ToolBox.StringFormatEnum.StringFormat_HTML;
             }
 
             //<DIV xmlns:msxsl="urn:schemas-microsoft-com:xslt"> </DIV>
-            moto = "^<DIV XMLNS=.+</DIV>$";
-            if (Regex.IsMatch(InputString, moto))
+            pattern = "^<DIV XMLNS=.+</DIV>$";
+            if (Regex.IsMatch(InputString, pattern))
             {
                 DisplayDebugMessage ("XHTML");
 
@@ -537,8 +537,8 @@ namespace TALTALIA
                 return ToolBox.StringFormatEnum.StringFormat_XHTML;
             }
 
-            moto = "^<IMG.+XMLNS=.+";
-            if (Regex.IsMatch(InputString, moto))
+            pattern = "^<IMG.+XMLNS=.+";
+            if (Regex.IsMatch(InputString, pattern))
             {
                 DisplayDebugMessage("XHTML image");
                
@@ -548,16 +548,16 @@ namespace TALTALIA
 
             // Matches text that starts with "{\RTF1\" and ends with "}". The doubled backslashes
             // stand for literal backslashes in the regex.
-            moto = "^[{]\\\\RTF1\\\\.+[}]$";
-            if (Regex.IsMatch(InputString, moto))
+            pattern = "^[{]\\\\RTF1\\\\.+[}]$";
+            if (Regex.IsMatch(InputString, pattern))
             {
                 DisplayDebugMessage ("RTF");
                 
                 return ToolBox.StringFormatEnum.StringFormat_RTF;
             }
 
-            moto = "^<.+>$";   
-            if (Regex.IsMatch(InputString, moto))
+            pattern = "^<.+>$";   
+            if (Regex.IsMatch(InputString, pattern))
             {
                 DisplayDebugMessage ("Other HTML");    
                 return ToolBox.StringFormatEnum.StringFormat_HTML_MAYBE;
