@@ -114,7 +114,6 @@ namespace TALTALIA
         /// </summary>
         public int CreateWorksheet(string sWorkBookName, string sWorksheetName)
         {
-            int iWSIndexFound = 1;
             // Locate the working workbook
             Workbook wbWorkbook = cMyWorkbooks[sWorkBookName];
             // Taken before the add, so new sheets always go after the current last sheet and the
@@ -146,8 +145,7 @@ namespace TALTALIA
 
             // A duplicate sheet name makes the Name assignment above throw, so this line is
             // reached only with a unique name.
-            iWSIndexFound = NewWorksheet.Index;
-            return iWSIndexFound;
+            return NewWorksheet.Index;
         }
 
         /// <summary>

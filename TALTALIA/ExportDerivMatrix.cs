@@ -382,11 +382,8 @@ namespace TALTALIA
         /// <returns></returns>
         public static string FormatRequirementBranch(Requirement reqNode)
         {
-            string reqBranchFormatted = string.Empty;
             // Formatted as "name - id".
-            reqBranchFormatted = reqNode.RequirementName + " - " + reqNode.RequirementID;
-
-            return reqBranchFormatted;
+            return reqNode.RequirementName + " - " + reqNode.RequirementID;
         }
 
         /// <summary>

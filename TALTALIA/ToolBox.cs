@@ -73,11 +73,7 @@ namespace TALTALIA
         /// <returns>The class name</returns>
         public static string ClassNameFromClassID(ISmSession smSession, short classID)
         {
-            // Class Name
-            string ClassName = smSession.MetaInfo.get_SmClass(classID).Name;
-
-            // Return result
-            return ClassName;
+            return smSession.MetaInfo.get_SmClass(classID).Name;
         }
 
         /// <summary>
@@ -88,11 +84,7 @@ namespace TALTALIA
         /// <returns>The class ID</returns>
         public static short ClassIDFromClassName(ISmSession smSession, string className)
         {
-            // Class ID
-            short ClassID = smSession.MetaInfo.get_SmClassByName(className).ClassId;
-
-            // Return result
-            return ClassID;
+            return smSession.MetaInfo.get_SmClassByName(className).ClassId;
         }
 
         /// <summary>
@@ -105,9 +97,7 @@ namespace TALTALIA
         {
             // Passing true to ObjectFromData asks for a full object built from the record. The
             // record itself is not changed.
-            ISmObject smObject = smSession.ObjectStore.ObjectFromData(smRecord, true);
-            // Return object
-            return smObject;
+            return smSession.ObjectStore.ObjectFromData(smRecord, true);
         }
 
         public static ISmObject LastRevisionObjectFromRecord(ISmSession smSession, SmRecord smRecord)
