@@ -361,7 +361,7 @@ namespace TALTALIA
         public void HierarchicalLinkObjectToCaptureModule(ISmObject oMyNewObject, ISmObject oParentFolder)
         {
             short iClassId = oMyNewObject.SmClass.DefaultHierachicalClassId;
-            SmRecord oAttributeRecordToAdd = null; ;
+            SmRecord oAttributeRecordToAdd = null;
             // Uses the class's default hierarchical link class; the comment at
             // LinkRequirementToProject expects this link to also connect the requirement to the
             // project.
@@ -386,7 +386,7 @@ namespace TALTALIA
             // Takes the first link class that joins the two classes; if there is none, indexing
             // [0] fails.
             short iClassIdDest = oMyNewObject.SmClass.GeneralLinks.GetLinkClasses(oProject.ClassId)[0].ClassId;
-            SmRecord oAttributeRecordToAdd = null; ;
+            SmRecord oAttributeRecordToAdd = null;
             oMyNewObject.LinkOneLevelEx(iClassIdDest, oProject, oAttributeRecordToAdd, SmtCustomBehavior);
         }
 

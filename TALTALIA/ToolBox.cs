@@ -166,7 +166,7 @@ namespace TALTALIA
         /// </summary>
         public static List<string> GetObjectHierarchicalPaths(ISmSession smSession, ISmObject smObject, List<string> walking = null)
         {
-            char c = '/';
+            char separator = '/';
             // Only parents whose super class matches this object's super class are followed.
             // Parents of any other kind end the climb, so that branch adds no path.
             short superClassID = smObject.SmClass.SuperClassId;
@@ -208,16 +208,16 @@ namespace TALTALIA
                     ISmObject smDerObjParent = smParents[i].Clone();
                 if (smDerObjParent.SmClass.SuperClassId == superClassID)
                     {
-                        foreach (string Path in GetObjectHierarchicalPaths(smSession, smDerObjParent, walking))
+                        foreach (string parentPath in GetObjectHierarchicalPaths(smSession, smDerObjParent, walking))
                         {
                             // If this key already appears in a parent path, the relation forms a
                             // cycle. That path is dropped.
-                            List<string> listHierarch = new List<string>(Path.Split(c));
+                            List<string> listHierarch = new List<string>(parentPath.Split(separator));
 
                             // Si l'element pere est dans la liste des Ids, detection d'un bouclage, On n'ajoute pas l'element
                             if (!listHierarch.Contains(rifID))
                             {
-                                parentTreeList.Add(Path + c + rifID);
+                                parentTreeList.Add(parentPath + separator + rifID);
                             }
                         }
                     }

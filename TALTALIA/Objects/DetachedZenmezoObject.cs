@@ -73,9 +73,7 @@ namespace TALTALIA.Objects
             {
                 throw new Exception("Multiple nodes found for the expression '" + xPathExpr + "' in the " + xmlNode.Name + " node.");
             }
-            XmlNode tempNode = xmlNodeList[0];
-
-            return tempNode.InnerText;
+            return xmlNodeList[0].InnerText;
         }
 
         protected void FillAttributes(XmlNode xmlNode) 
@@ -99,8 +97,7 @@ namespace TALTALIA.Objects
         /// <param name="xmlNode"></param>
         protected void GetBaseAttributes(ISmSession smSession, XmlNode xmlNode)
         {
-            string className = GetXMLValue(xmlNode, "@Name");
-            this._ClassName = className;
+            this._ClassName = GetXMLValue(xmlNode, "@Name");
 
             this._XmlId = GetXMLValue(xmlNode, "@Id");
             FillAttributes(xmlNode);
