@@ -246,7 +246,7 @@ namespace TALTALIA {
             //Excel Factor Create Workbook
             int iprog = 0;
             int iWorkSheetIndex = 1;
-            int iSmartTeamRows = 2;
+            int iRowToWrite = 2;
             int iExcelRow = 0;
             // This is never changed, so exported headers always use internal attribute names,
             // which the import can take without a lookup.
@@ -318,9 +318,9 @@ namespace TALTALIA {
                         UpdateProgressbarMaximumSafe(oMyObjects.Count);
                         // Only whether iprog is zero matters, because ProgressChanged treats 0 as
                         // "show the form" and anything else as one step. For example, Maximum 10
-                        // with iSmartTeamRows 2 gives floor((10 - 3) / 10 * 100) = 70, while
+                        // with iRowToWrite 2 gives floor((10 - 3) / 10 * 100) = 70, while
                         // Maximum 3 gives 0, so that object does not step the bar.
-                        iprog = (int)(Math.Floor(((decimal)(progressBar1.Maximum) - (iSmartTeamRows + 1)) / (decimal)(progressBar1.Maximum) * 100));
+                        iprog = (int)(Math.Floor(((decimal)(progressBar1.Maximum) - (iRowToWrite + 1)) / (decimal)(progressBar1.Maximum) * 100));
                         // Clone, then Retrieve, so the attribute data is loaded before it is read.
                         myObject = oMyObjects[selected].Clone();
                         myObject.Retrieve();
@@ -332,7 +332,7 @@ namespace TALTALIA {
                             if (iWorkSheetIndex == -1) { throw new System.Exception("Worksheet creation/find failed"); }
                             // This is the next free row after the used range. With only the header
                             // present it is row 2, and column 1 then gets the number 1.
-                            iSmartTeamRows = fExcel.UsedRowsCount(sCurrentWorkBook, iWorkSheetIndex) + 1;
+                            iRowToWrite = fExcel.UsedRowsCount(sCurrentWorkBook, iWorkSheetIndex) + 1;
                             for (int selectedAttribute = 0; selectedAttribute < myObject.SmClass.Attributes.Count; selectedAttribute++)
                             {
                                 sCellValue = "";
@@ -357,8 +357,8 @@ namespace TALTALIA {
                                             sCellValue = myObject.Data.get_ValueAsString(sAttributeName);
                                         }
                                     }
-                                    iExcelRow = iSmartTeamRows - 1;
-                                    fExcel.WriteCell(sCurrentWorkBook, iWorkSheetIndex, iSmartTeamRows, 1, iExcelRow.ToString());
+                                    iExcelRow = iRowToWrite - 1;
+                                    fExcel.WriteCell(sCurrentWorkBook, iWorkSheetIndex, iRowToWrite, 1, iExcelRow.ToString());
                                     // The rich-text content is decoded and written to its own
                                     // folder, named <ClassId>_<ObjectId>, under the timestamp
                                     // folder. The file name RTF_CONTENT_SRC.rtf is the same for
@@ -378,7 +378,7 @@ namespace TALTALIA {
 
                                         if (File.Exists(sContentFilePath))
                                         {
-                                            fExcel.WriteHyperLink(sCurrentWorkBook, iWorkSheetIndex, iSmartTeamRows, selectedAttribute + 3, "RTF_CONTENT_SRC.rtf", sContentFilePath);
+                                            fExcel.WriteHyperLink(sCurrentWorkBook, iWorkSheetIndex, iRowToWrite, selectedAttribute + 3, "RTF_CONTENT_SRC.rtf", sContentFilePath);
                                         }
                                         else
                                         {
@@ -388,14 +388,14 @@ namespace TALTALIA {
                                     }
                                     else
                                     {
-                                        fExcel.WriteCell(sCurrentWorkBook, iWorkSheetIndex, iSmartTeamRows, selectedAttribute + 3, sCellValue);
+                                        fExcel.WriteCell(sCurrentWorkBook, iWorkSheetIndex, iRowToWrite, selectedAttribute + 3, sCellValue);
                                     }
 
                                     // The description is also copied into column 2. The import
                                     // maps column 2 to TDM_DESCRIPTION, so the round trip depends
                                     // on this copy.
                                     if (sAttributeName == "TDM_DESCRIPTION") {
-                                        fExcel.WriteCell(sCurrentWorkBook, iWorkSheetIndex, iSmartTeamRows, 2, sCellValue);
+                                        fExcel.WriteCell(sCurrentWorkBook, iWorkSheetIndex, iRowToWrite, 2, sCellValue);
                                     }
                                 }
                             }
@@ -534,7 +534,6 @@ namespace TALTALIA {
 
             int iprog = 0;
             int iWorkSheetIndex = 1;
-            int iSmartTeamRows = 0;
             int iColumnCount = 0;
             int iRowCount = 0;
             int iFileCount = 0;
