@@ -195,12 +195,12 @@ namespace TALTALIA
         {
             _smSession = smSession;
 
-            ISmObject obj = ToolBox.ObjectFromRecord(_smSession, smRecord);
+            ISmObject smObj = ToolBox.ObjectFromRecord(_smSession, smRecord);
 
             //Load requirement attributes
-            ToolBox.RefreshObjectAttributes(_smSession, ref obj, "TDM_ID;TDM_DESCRIPTION");
+            ToolBox.RefreshObjectAttributes(_smSession, ref smObj, "TDM_ID;TDM_DESCRIPTION");
 
-            _innerSmObject = obj;
+            _innerSmObject = smObj;
 
             InitRequirement();
         }
