@@ -323,8 +323,7 @@ namespace TALTALIA
         public static string GetExcelTemplatePath(SmSession smSession)
         {
             // The template is looked up under the session home directory in initfile/ZENMEZO.
-            string excelTmplFolder = Path.Combine(smSession.Config.HomeDirectory, @"initfile/ZENMEZO/" + DM_EXCEL_TEMPLATEFILENAME);
-            return excelTmplFolder;
+            return Path.Combine(smSession.Config.HomeDirectory, @"initfile/ZENMEZO/" + DM_EXCEL_TEMPLATEFILENAME);
 
         }
 
@@ -383,11 +382,8 @@ namespace TALTALIA
         /// <returns></returns>
         public static string FormatRequirementBranch(Requirement reqNode)
         {
-            string reqBranchFormatted = string.Empty;
             // Formatted as "name - id".
-            reqBranchFormatted = reqNode.RequirementName + " - " + reqNode.RequirementID;
-
-            return reqBranchFormatted;
+            return reqNode.RequirementName + " - " + reqNode.RequirementID;
         }
 
         /// <summary>

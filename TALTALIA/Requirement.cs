@@ -195,12 +195,12 @@ namespace TALTALIA
         {
             _smSession = smSession;
 
-            ISmObject obj = ToolBox.ObjectFromRecord(_smSession, smRecord);
+            ISmObject smObj = ToolBox.ObjectFromRecord(_smSession, smRecord);
 
             //Load requirement attributes
-            ToolBox.RefreshObjectAttributes(_smSession, ref obj, "TDM_ID;TDM_DESCRIPTION");
+            ToolBox.RefreshObjectAttributes(_smSession, ref smObj, "TDM_ID;TDM_DESCRIPTION");
 
-            _innerSmObject = obj;
+            _innerSmObject = smObj;
 
             InitRequirement();
         }
@@ -260,7 +260,7 @@ namespace TALTALIA
 
 
             //Build children requirement Tree
-            if ((this.Depth + 1) < 5)
+            if ((this.Depth + 1) < ExportDerivMatrix.DM_MAX_DEPTH)
             {
                 foreach (Requirement chldReq in ChildrenRequirements)
                 {

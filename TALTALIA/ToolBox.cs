@@ -73,11 +73,7 @@ namespace TALTALIA
         /// <returns>The class name</returns>
         public static string ClassNameFromClassID(ISmSession smSession, short classID)
         {
-            // Class Name
-            string ClassName = smSession.MetaInfo.get_SmClass(classID).Name;
-
-            // Return result
-            return ClassName;
+            return smSession.MetaInfo.get_SmClass(classID).Name;
         }
 
         /// <summary>
@@ -88,11 +84,7 @@ namespace TALTALIA
         /// <returns>The class ID</returns>
         public static short ClassIDFromClassName(ISmSession smSession, string className)
         {
-            // Class ID
-            short ClassID = smSession.MetaInfo.get_SmClassByName(className).ClassId;
-
-            // Return result
-            return ClassID;
+            return smSession.MetaInfo.get_SmClassByName(className).ClassId;
         }
 
         /// <summary>
@@ -105,9 +97,7 @@ namespace TALTALIA
         {
             // Passing true to ObjectFromData asks for a full object built from the record. The
             // record itself is not changed.
-            ISmObject smObject = smSession.ObjectStore.ObjectFromData(smRecord, true);
-            // Return object
-            return smObject;
+            return smSession.ObjectStore.ObjectFromData(smRecord, true);
         }
 
         public static ISmObject LastRevisionObjectFromRecord(ISmSession smSession, SmRecord smRecord)
@@ -176,7 +166,7 @@ namespace TALTALIA
         /// </summary>
         public static List<string> GetObjectHierarchicalPaths(ISmSession smSession, ISmObject smObject, List<string> walking = null)
         {
-            char c = '/';
+            char separator = '/';
             // Only parents whose super class matches this object's super class are followed.
             // Parents of any other kind end the climb, so that branch adds no path.
             short superClassID = smObject.SmClass.SuperClassId;
@@ -218,16 +208,16 @@ namespace TALTALIA
                     ISmObject smDerObjParent = smParents[i].Clone();
                 if (smDerObjParent.SmClass.SuperClassId == superClassID)
                     {
-                        foreach (string Path in GetObjectHierarchicalPaths(smSession, smDerObjParent, walking))
+                        foreach (string parentPath in GetObjectHierarchicalPaths(smSession, smDerObjParent, walking))
                         {
                             // If this key already appears in a parent path, the relation forms a
                             // cycle. That path is dropped.
-                            List<string> listHierarch = new List<string>(Path.Split(c));
+                            List<string> listHierarch = new List<string>(parentPath.Split(separator));
 
                             // Si l'element pere est dans la liste des Ids, detection d'un bouclage, On n'ajoute pas l'element
                             if (!listHierarch.Contains(rifID))
                             {
-                                parentTreeList.Add(Path + c + rifID);
+                                parentTreeList.Add(parentPath + separator + rifID);
                             }
                         }
                     }
@@ -254,10 +244,10 @@ namespace TALTALIA
         {
 
             // List of restricted attributes
-            List<string> ListeAttributRestricted = new List<string>(new string[] { "OBJECT_ID", "CLASS_ID", "STATE", "XHTML_FROM_REQUIREMENT_CONTENT", "TDM_SECURED_BY" });
+            List<string> restrictedAttributes = new List<string>(new string[] { "OBJECT_ID", "CLASS_ID", "STATE", "XHTML_FROM_REQUIREMENT_CONTENT", "TDM_SECURED_BY" });
             
             // If attribute is restricted, nothing is filled
-            if (ListeAttributRestricted.Contains(attributeName))
+            if (restrictedAttributes.Contains(attributeName))
             {
                 // System, lifecycle, security and generated-content attributes are never written
                 // from imported data. The caller can tell these were skipped because false is
@@ -328,19 +318,19 @@ namespace TALTALIA
         /// <returns></returns>
         public static string[] OpenFileDialog(string sTitle, string sFilter, bool bAllowMultiSelection)
         {
-            OpenFileDialog OBJ_OPENFILE = new OpenFileDialog();
+            OpenFileDialog dialog = new OpenFileDialog();
 
-            OBJ_OPENFILE.Title = sTitle;
-            OBJ_OPENFILE.Filter = sFilter;
-            OBJ_OPENFILE.Multiselect = bAllowMultiSelection;
+            dialog.Title = sTitle;
+            dialog.Filter = sFilter;
+            dialog.Multiselect = bAllowMultiSelection;
 
             // The dialog result is not checked. On cancel, FileName is an empty string and
             // FileNames is an empty array, so callers must handle those values.
-            OBJ_OPENFILE.ShowDialog();
+            dialog.ShowDialog();
 
             // When multi-select is off, the one file still comes back as a single-element array so
             // callers can handle both modes the same way.
-            return (bAllowMultiSelection) ? OBJ_OPENFILE.FileNames : new string[] { OBJ_OPENFILE.FileName };
+            return (bAllowMultiSelection) ? dialog.FileNames : new string[] { dialog.FileName };
         }
 
 
@@ -420,24 +410,19 @@ namespace TALTALIA
         {
             // Object IDs are unique only within a class, so the class ID comes first. For example,
             // class 12 and object 345 give "12;345".
-            string uniqueID = smObject.ClassId + ";" + smObject.ObjectId;
-            return uniqueID;
+            return smObject.ClassId + ";" + smObject.ObjectId;
         }
 
 
         public static string ConvertRTFToMSXHTML(string rtfString)
         {
-            string temp 
-                = (new CSE_RM.clsCommonXHTMLConversionsClass()).EncodeRTF2ContentData(rtfString);
-            return temp;
+            return new CSE_RM.clsCommonXHTMLConversionsClass().EncodeRTF2ContentData(rtfString);
         }
 
 
         public static string ConvertMSXHTMLToRTF(string msString, string tmpDir)
         {
-            string temp
-                = (new CSE_RM.clsCommonXHTMLConversionsClass()).DecodeContentData(msString, tmpDir);
-            return temp;
+            return new CSE_RM.clsCommonXHTMLConversionsClass().DecodeContentData(msString, tmpDir);
         }
 
 
@@ -447,7 +432,7 @@ namespace TALTALIA
         /// </summary>
         public static int ConvertToRTF(string RawContent, ref string RtfContent, string TempPath)
         {
-            ToolBox.StringFormatEnum MyEnum;
+            ToolBox.StringFormatEnum stringFormat;
             String filename = "";
 
             int functionReturnValue = 0;
@@ -457,11 +442,11 @@ namespace TALTALIA
                 // An empty string is treated as raw text, so the format patterns never run on it.
                 if (RawContent.Length > 0)
                 {
-                    MyEnum = GetStringType(RawContent);
+                    stringFormat = GetStringType(RawContent);
                 }
                 else
                 {
-                    MyEnum = ToolBox.StringFormatEnum.StringFormat_RAW;
+                    stringFormat = ToolBox.StringFormatEnum.StringFormat_RAW;
                 }
 
                 // The temporary directory is created on demand, because it may not exist before
@@ -469,7 +454,7 @@ namespace TALTALIA
                 if (!System.IO.Directory.Exists(TempPath))
                     System.IO.Directory.CreateDirectory(TempPath);
 
-                switch (MyEnum)
+                switch (stringFormat)
                 {
                     case ToolBox.StringFormatEnum.StringFormat_XHTML:
                         // GetTempFileName already returns a full path, so Path.Combine ends up
@@ -512,29 +497,29 @@ namespace TALTALIA
             InputString = InputString.Replace("\r", "");
             InputString = InputString.Replace("\n", "");
 
-            string moto;
+            string pattern;
 
 
             // The order of the checks matters. Full HTML documents are tested first, then XHTML
             // div and image wrappers, then RTF. The loose "<...>" test has to stay last, because
             // it would also match every HTML and XHTML pattern above it.
-            moto = "^<[!]DOCTYPE HTML.+</HTML>$";  
-            if (Regex.IsMatch(InputString, moto))
+            pattern = "^<[!]DOCTYPE HTML.+</HTML>$";  
+            if (Regex.IsMatch(InputString, pattern))
             {
                 DisplayDebugMessage ("HTML");
                 return ToolBox.StringFormatEnum.StringFormat_HTML;
             }
 
-            moto = "^<HTML.+</HTML>$";           
-            if (Regex.IsMatch(InputString, moto))
+            pattern = "^<HTML.+</HTML>$";           
+            if (Regex.IsMatch(InputString, pattern))
             {
                 DisplayDebugMessage ("HTML");
                 return ToolBox.StringFormatEnum.StringFormat_HTML;
             }
 
             //<DIV xmlns:msxsl="urn:schemas-microsoft-com:xslt"> </DIV>
-            moto = "^<DIV XMLNS=.+</DIV>$";
-            if (Regex.IsMatch(InputString, moto))
+            pattern = "^<DIV XMLNS=.+</DIV>$";
+            if (Regex.IsMatch(InputString, pattern))
             {
                 DisplayDebugMessage ("XHTML");
 
@@ -542,8 +527,8 @@ namespace TALTALIA
                 return ToolBox.StringFormatEnum.StringFormat_XHTML;
             }
 
-            moto = "^<IMG.+XMLNS=.+";
-            if (Regex.IsMatch(InputString, moto))
+            pattern = "^<IMG.+XMLNS=.+";
+            if (Regex.IsMatch(InputString, pattern))
             {
                 DisplayDebugMessage("XHTML image");
                
@@ -553,16 +538,16 @@ namespace TALTALIA
 
             // Matches text that starts with "{\RTF1\" and ends with "}". The doubled backslashes
             // stand for literal backslashes in the regex.
-            moto = "^[{]\\\\RTF1\\\\.+[}]$";
-            if (Regex.IsMatch(InputString, moto))
+            pattern = "^[{]\\\\RTF1\\\\.+[}]$";
+            if (Regex.IsMatch(InputString, pattern))
             {
                 DisplayDebugMessage ("RTF");
                 
                 return ToolBox.StringFormatEnum.StringFormat_RTF;
             }
 
-            moto = "^<.+>$";   
-            if (Regex.IsMatch(InputString, moto))
+            pattern = "^<.+>$";   
+            if (Regex.IsMatch(InputString, pattern))
             {
                 DisplayDebugMessage ("Other HTML");    
                 return ToolBox.StringFormatEnum.StringFormat_HTML_MAYBE;

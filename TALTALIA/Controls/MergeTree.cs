@@ -52,8 +52,7 @@ namespace TALTALIA.Controls {
             //2) create the icons
             do {
                 PictureBox newPicBox = new PictureBox();
-                PossibleChoice newPicBoxChoice;
-                newPicBoxChoice = ((MergeObject)node.Tag).MergeChoice;
+                PossibleChoice newPicBoxChoice = ((MergeObject)node.Tag).MergeChoice;
                 // A single available choice leaves nothing to step to, so the box is disabled.
                 if (  ((MergeObject)node.Tag).AvailableChoices.Count == 1 ){
                     newPicBox.Enabled = false;
@@ -102,8 +101,8 @@ namespace TALTALIA.Controls {
                 }
                 // Steps to the next allowed choice and wraps at the end. With three choices, index
                 // 2 gives (2+1) % 3 = 0, back to the first.
-                int incrementOne = (mergeChoiceIndex+1) % mergeObject.AvailableChoices.Count;
-                mergeObject.MergeChoice = mergeObject.AvailableChoices[incrementOne];
+                int nextChoiceIndex = (mergeChoiceIndex+1) % mergeObject.AvailableChoices.Count;
+                mergeObject.MergeChoice = mergeObject.AvailableChoices[nextChoiceIndex];
                 pictureBox.Image = Choices[mergeObject.MergeChoice];
            }
         }
@@ -138,15 +137,14 @@ namespace TALTALIA.Controls {
                 ToolStripMenuItem ctm = new ToolStripMenuItem(choiceText, Choices[pc]);
                 // The click handler reads the chosen action from this tag.
                 ctm.Tag = pc;
-                ctm.Click += new EventHandler(overwriteToolStripMenuItem_Click);
+                ctm.Click += new EventHandler(choiceMenuItem_Click);
                 menuSender.Items.Add(ctm);
             }
         }
-        void overwriteToolStripMenuItem_Click(object sender, EventArgs e) {
+        void choiceMenuItem_Click(object sender, EventArgs e) {
             ToolStripMenuItem senderItem = (ToolStripMenuItem)sender;
             ContextMenuStrip menu = (ContextMenuStrip)senderItem.Owner;
-            PossibleChoice chosenChoice = PossibleChoice.KeepUnchanged;
-            chosenChoice = (PossibleChoice)senderItem.Tag;
+            PossibleChoice chosenChoice = (PossibleChoice)senderItem.Tag;
             PictureBox pictureBox = (PictureBox)menu.SourceControl;
             TreeNode node = (TreeNode)pictureBox.Tag;
             MergeObject mergeObject = (MergeObject)node.Tag;
